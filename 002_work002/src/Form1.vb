@@ -86,7 +86,7 @@ Public Class Form1
             img.SelectActiveFrame(dim1, pno)
             ' Pages are saved as 1.png to N.png. Str puts a leading space before positive numbers,
             ' so Trim is needed.
-            img.Save(tmp_out_folder + "\" + Str(pno + 1).Trim + ".png", System.Drawing.Imaging.ImageFormat.Png)
+            img.Save((tmp_out_folder + "\" + Str(pno + 1).Trim + ".png").Replace("\"c, IO.Path.DirectorySeparatorChar), System.Drawing.Imaging.ImageFormat.Png)
             Me.ListBox1.Items.Add(tmp_out_folder + "\" + Str(pno + 1).Trim + ".png")
             Me.Label2.Text = Str(pno + 1) + "枚目/" + Str(maxPage).Trim
             Application.DoEvents()
