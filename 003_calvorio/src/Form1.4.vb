@@ -300,7 +300,7 @@ pass:
         b = Path.ChangeExtension(b, "jpg")
         ' This copy is written before the row loop and the second one after it, so any change the
         ' loop makes to the image shows only in the second.
-        pctSource.Image.Save(b, System.Drawing.Imaging.ImageFormat.Jpeg)
+        pctSource.Image.Save(b.Replace("\"c, Path.DirectorySeparatorChar), System.Drawing.Imaging.ImageFormat.Jpeg)
 
         seikai_blank_filenam = b
 
@@ -323,7 +323,7 @@ pass:
             Application.DoEvents()
         Next
 
-        fnam = seikaifilenam
+        fnam = Path.GetFileName(seikaifilenam)
 
         Do
             i = InStr(fnam, "\")
@@ -350,7 +350,7 @@ pass:
         End If
 
         fnam = Path.ChangeExtension(fnam, "jpg")
-        pctSource.Image.Save(fnam, System.Drawing.Imaging.ImageFormat.Jpeg)
+        pctSource.Image.Save(fnam.Replace("\"c, Path.DirectorySeparatorChar), System.Drawing.Imaging.ImageFormat.Jpeg)
         parameter = fnam
 
         Dim a_info As String
@@ -490,7 +490,7 @@ ERR_:
     End Sub
 
     Private Sub LinkLabel1_LinkClicked(ByVal sender As System.Object, _
-    ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs)
+    ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LinkLabel1.LinkClicked
 
         ' The grid size is read before loading, because chk_gyou checks against these values.
         hyou_yoko_su = Val(TextBox9.Text)
@@ -639,7 +639,7 @@ ERR_:
         Label25.Top = LinkLabel2.Top + LinkLabel2.Height + 10
 
     End Sub
-    Private Sub PictureBox1_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs)
+    Private Sub PictureBox1_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles PictureBox1.Paint
         If PictureBox1.Visible = True Then DrawPage(e.Graphics)
     End Sub
 
@@ -674,7 +674,7 @@ pass_:
     ''' Non-numeric text reads as 0 and becomes 14. TextBox9 is also clamped whenever TextBox8
     ''' changes.
     ''' </summary>
-    Private Sub TextBox8_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub TextBox8_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox8.TextChanged
         If Val(TextBox8.Text) < 14 Then
             TextBox8.Text = 14
         End If
@@ -690,7 +690,7 @@ pass_:
         End If
     End Sub
 
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         disp_seikai_set(False)
         If seikaifilenam = "" Then
 
@@ -706,11 +706,11 @@ pass_:
         DrawPage(e.Graphics)
     End Sub
 
-    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
         TabControl1.Hide()
     End Sub
 
-    Private Sub LinkLabel3_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs)
+    Private Sub LinkLabel3_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LinkLabel3.LinkClicked
         read_kaitou_data()
     End Sub
 

@@ -146,28 +146,7 @@ Partial Friend Class Form1
         Form5.DataGridView1.ColumnHeadersHeight = 20
         ' When no point values are registered, every list row containing a "1" becomes its own
         ' one-row group worth 1 point. More than 300 groups closes the form and ends the program.
-        If groupe_count <= 0 Or Not haiten_ok Then
-            ' 配点を求めていないときは、ここの配点登録処理を実行する
-            groupe_count = 0
-            For k = 1 To ListBox1.Items.Count - 1
-                s5 = ListBox1.Items.Item(k - 1)
-                s5 = RTrim(LTrim(s5))
-                If InStr(s5, "1") > 0 Then
-                    If s5 = "終端" Then Exit For
-                    groupe_count = groupe_count + 1
-                    If groupe_count > 300 Then
-                        MsgBox("採点対象行が大きすぎます、続行不可能です。")
-                        Close()
-                        End
-                    End If
-                    groupe(groupe_count, 1) = k
-                    groupe(groupe_count, 2) = k
-                    groupe(groupe_count, 3) = 1
-                End If
-            Next k
-            haiten_ok = True
-            LinkLabel15.Enabled = True
-        End If
+        If groupe_count <= 0 Or Not haiten_ok Then set_groupe_default()
 
         kai = 4
 
@@ -1173,7 +1152,7 @@ Partial Friend Class Form1
                 pctSource.Refresh()
 
                 If RadioButton18.Checked Then
-                    ss = ak
+                    ss = System.IO.Path.GetFileName(ak)
                     ta = Len(ss)
                     ' The directory and extension are stripped by hand. For example,
                     ' "C:\a\b.x.png" becomes "b.x".
@@ -1206,7 +1185,7 @@ Partial Friend Class Form1
                         If rls_fn <> nwfile_name Then Exit Do
                         nwfile_name = "N_" & nwfile_name
                     Loop While True
-                    pctSource.Image.Save(nwfile_name2, Imaging.ImageFormat.Jpeg)
+                    pctSource.Image.Save(nwfile_name2.Replace("\"c, System.IO.Path.DirectorySeparatorChar), Imaging.ImageFormat.Jpeg)
                 End If
             Next g_cnt2
 
@@ -1241,5 +1220,32 @@ quit_de_yo:
         RadioButton5.Checked = setti
         RadioButton6.Checked = Not setti
 
+    End Sub
+    ''' <summary>
+    ''' One group of 1 point for each row of ListBox1 that holds a mark; grading is enabled.
+    ''' </summary>
+    Private Sub set_groupe_default()
+        Dim k As Integer
+        Dim s5 As String
+        ' 配点を求めていないときは、ここの配点登録処理を実行する
+        groupe_count = 0
+        For k = 1 To ListBox1.Items.Count - 1
+            s5 = ListBox1.Items.Item(k - 1)
+            s5 = RTrim(LTrim(s5))
+            If InStr(s5, "1") > 0 Then
+                If s5 = "終端" Then Exit For
+                groupe_count = groupe_count + 1
+                If groupe_count > 300 Then
+                    MsgBox("採点対象行が大きすぎます、続行不可能です。")
+                    Close()
+                    End
+                End If
+                groupe(groupe_count, 1) = k
+                groupe(groupe_count, 2) = k
+                groupe(groupe_count, 3) = 1
+            End If
+        Next k
+        haiten_ok = True
+        LinkLabel15.Enabled = True
     End Sub
 End Class

@@ -3,7 +3,7 @@ Imports System.Drawing.Imaging
 Partial Friend Class Form1
     Inherits System.Windows.Forms.Form
 
-    Private Sub CheckBox2_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub CheckBox2_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBox2.CheckedChanged
         Form3.CheckBox2.Checked = CheckBox2.Checked
     End Sub
 
@@ -511,7 +511,7 @@ err_rtn:
         get_pos_x = -1
 
     End Function
-    Private Sub ComboBox2_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub ComboBox2_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBox2.SelectedIndexChanged
         Dim c_size_x() = {74, 59, 50, 36}
         Dim c_size_y() = {33, 30, 23, 33}
         Dim result As Integer
@@ -584,7 +584,7 @@ set_size:
             Dim strS As String = My.Computer.Info.OSFullName '"Microsoft Windows 7 ultimate"
             ' Example: "Microsoft Windows 7 Ultimate" gives "7 U", which is Val 7. Names without
             ' this prefix skip the check.
-            If strS.Substring(0, 17) = "Microsoft Windows" Then
+            If strS.StartsWith("Microsoft Windows") Then
                 If Val(strS.Substring(18, 3)) < 10 Then
                     MsgBox("この手続き(PDFから画像を抽出)は Windows 10 以上以外では行えません。")
                     Return -1
@@ -637,7 +637,7 @@ set_size:
 
                     cur = cur + 1
                     ReDim Preserve multi_file_names(cur)
-                    multi_file_names(cur) = tmp
+                    multi_file_names(cur) = tmp.Replace("\"c, Path.DirectorySeparatorChar)
                 End If
             Loop
             lret = cur

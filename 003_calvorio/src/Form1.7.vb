@@ -356,11 +356,11 @@ L2:
 
     End Sub
 
-    Private Sub Button10_MouseMove(sender As Object, e As MouseEventArgs)
+    Private Sub Button10_MouseMove(sender As Object, e As MouseEventArgs) Handles Button10.MouseMove
         Button10.Cursor = Cursors.Default
     End Sub
 
-    Private Sub Button6_Click(sender As Object, e As EventArgs)
+    Private Sub Button6_Click(sender As Object, e As EventArgs) Handles Button6.Click
         If Button6.Text = "表示" Then
             TextBox14.PasswordChar = ""
 
@@ -374,7 +374,7 @@ L2:
 
     End Sub
 
-    Private Sub Button7_Click_1(sender As Object, e As EventArgs)
+    Private Sub Button7_Click_1(sender As Object, e As EventArgs) Handles Button7.Click
         GroupBox14.Visible = False
     End Sub
     ''' <summary>
