@@ -144,13 +144,13 @@ Partial Class Form1
         Me.Button5.Name = "Button5"
         Me.Button5.Size = New System.Drawing.Size(56, 18)
         Me.Button5.TabIndex = 13
-        Me.Button5.Text = "中断"
+        Me.Button5.Text = "再実行"
         Me.Button5.UseVisualStyleBackColor = True
         '
         'Form1
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 12.0!)
-        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.None
         Me.ClientSize = New System.Drawing.Size(980, 594)
         Me.Controls.Add(Me.Button5)
         Me.Controls.Add(Me.Panel1)
