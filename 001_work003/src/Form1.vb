@@ -50,13 +50,28 @@ Public Class Form1
         Return blnResult
 
     End Function
+    ''' <summary>
+    ''' Mono names every other process that it runs after itself (mono-sgen), not after the
+    ''' program: there a copy of this program is a process whose command line names its file.
+    ''' </summary>
+    Private Shared Function copy_under_mono() As Boolean
+        Dim me_ As Process = Process.GetCurrentProcess
+        Dim exe As String = IO.Path.GetFileName(Application.ExecutablePath)
+        For Each p As Process In Process.GetProcessesByName(IO.Path.GetFileNameWithoutExtension(me_.MainModule.FileName))
+            Try
+                If p.Id <> me_.Id AndAlso IO.File.ReadAllText("/proc/" & p.Id & "/cmdline").Contains(exe) Then Return True
+            Catch ex As Exception
+            End Try
+        Next
+        Return False
+    End Function
     Private Sub Form1_Shown(sender As Object, e As EventArgs) Handles Me.Shown
         Dim prsAry() As Diagnostics.Process =
         Diagnostics.Process.GetProcessesByName(
             Diagnostics.Process.GetCurrentProcess.ProcessName)
         ' UBound above 0 means at least one other process with this name is running, so this
         ' instance leaves at once with exit code 0.
-        If UBound(prsAry) > 0 Then
+        If UBound(prsAry) > 0 Or copy_under_mono() Then
             System.Environment.ExitCode = 0
             Me.Close()
             Exit Sub
@@ -96,6 +111,7 @@ Public Class Form1
         Dim i_tgt As String = tmp_out_folder & "\"
 
         FileOpen(1, out_file, OpenMode.Output)
+        ListBox1.Items.Clear()
 
         If seikai_or_not Then
             Me.Width = 996
@@ -205,6 +221,8 @@ Public Class Form1
     End Sub
 
     Private Sub Button5_Click(sender As Object, e As EventArgs) Handles Button5.Click
+        cancel_flg = False
+        Me.Button3.Enabled = True
         get_png()
     End Sub
 End Class

@@ -77,7 +77,7 @@ Partial Class Form1
         ' UBound is the process count minus one, so a value above zero means another process with
         ' this name is already running besides this one. End stops the program at once, before any
         ' folder is created.
-        If UBound(Process.GetProcessesByName(Process.GetCurrentProcess.ProcessName)) > 0 Then   'プログラムの2重起動を拒否する
+        If UBound(Process.GetProcessesByName(Process.GetCurrentProcess.ProcessName)) > 0 Or copy_under_mono() Then   'プログラムの2重起動を拒否する
             MsgBox("このプログラムの二重起動はできません。", , "Evvonix Ver4.9 二重起動")
             End
         End If
@@ -355,6 +355,22 @@ L2:
 
 
     End Sub
+
+    ''' <summary>
+    ''' Mono names every other process that it runs after itself (mono-sgen), not after the
+    ''' program: there a copy of this program is a process whose command line names its file.
+    ''' </summary>
+    Private Shared Function copy_under_mono() As Boolean
+        Dim me_ As Process = Process.GetCurrentProcess
+        Dim exe As String = IO.Path.GetFileName(Application.ExecutablePath)
+        For Each p As Process In Process.GetProcessesByName(IO.Path.GetFileNameWithoutExtension(me_.MainModule.FileName))
+            Try
+                If p.Id <> me_.Id AndAlso IO.File.ReadAllText("/proc/" & p.Id & "/cmdline").Contains(exe) Then Return True
+            Catch ex As Exception
+            End Try
+        Next
+        Return False
+    End Function
 
     Private Sub Button10_MouseMove(sender As Object, e As MouseEventArgs) Handles Button10.MouseMove
         Button10.Cursor = Cursors.Default
