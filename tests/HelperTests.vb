@@ -1,5 +1,6 @@
 ''' <summary>
-''' work003 (images out of a ZIP) and work002 (pages of a multi-page TIF/GIF), started as the
+''' work003 (images out of a ZIP), work002 (pages of a multi-page TIF/GIF) and work001 (pages of
+''' a PDF, built from work002's files), started as the
 ''' main program starts them: ",FILE,FLAG,FOLDER".
 ''' </summary>
 <TestFixture>
@@ -119,6 +120,41 @@ Public Class HelperTests
         Dim p As Process = StartHelper("work002.exe", "," & Tif() & ",true," & outDir)
         ClickIn(ReviewWindow(outDir), 759, 568)
         Keys(WaitWindow("work002"), "Return")
+        Assert.That(Finish(p), Iz.EqualTo(0))
+        Assert.That(Listed(), Iz.EqualTo({"9999999999"}))
+    End Sub
+
+    Private Function Pdf() As String
+        Dim file As String = Path.Combine(dir, "two pages.pdf")
+        SavePdf(file, "0 0 0 rg 10 10 50 50 re f", "0 0 1 rg 0 0 300 200 re f")
+        Return file
+    End Function
+
+    <Test>
+    Public Sub W1_1_RendersEveryPageAsPngAndListsThem()
+        File.WriteAllText(Path.Combine(outDir, "old.txt"), "left over")
+        Dim code As Integer = Finish(StartHelper("work001.exe", "," & Pdf() & ",false," & outDir))
+        Assert.That(code, Iz.EqualTo(2))
+        Assert.That(Listed(), Iz.EqualTo({outDir & "\1.png", outDir & "\2.png"}))
+        Assert.That(Directory.GetFiles(outDir).Select(Function(f) Path.GetFileName(f)), Iz.EquivalentTo({"1.png", "2.png", "dest_files.txt"}))
+        Using page2 As New Bitmap(Path.Combine(outDir, "2.png"))
+            Assert.That(page2.GetPixel(page2.Width \ 2, page2.Height \ 2).ToArgb(), Iz.EqualTo(Color.Blue.ToArgb()))
+        End Using
+    End Sub
+
+    <Test>
+    Public Sub W1_2_ReviewPreviewsAndReturnsTheChosenPage()
+        Dim p As Process = StartHelper("work001.exe", "," & Pdf() & ",true," & outDir)
+        ChooseInHelper(outDir, "Down", TifList, TifPreview, Color.Blue)
+        Assert.That(Finish(p), Iz.EqualTo(2))
+        Assert.That(Listed(), Iz.EqualTo({outDir & "\2.png"}))
+    End Sub
+
+    <Test>
+    Public Sub W1_3_CancelLeavesTheMarker()
+        Dim p As Process = StartHelper("work001.exe", "," & Pdf() & ",true," & outDir)
+        ClickIn(ReviewWindow(outDir), 759, 568)
+        Keys(WaitWindow("work001"), "Return")
         Assert.That(Finish(p), Iz.EqualTo(0))
         Assert.That(Listed(), Iz.EqualTo({"9999999999"}))
     End Sub

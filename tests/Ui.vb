@@ -58,7 +58,7 @@ Public Module Ui
     End Function
 
     ''' <summary>
-    ''' The first window named so, waited for. xdotool's own search matches no name beyond ASCII,
+    ''' The first window named so ("*END": whose name ends so), waited for. xdotool's own search matches no name beyond ASCII,
     ''' so the names are compared here.
     ''' </summary>
     Public Function WaitWindow(name As String, Optional seconds As Integer = 30) As String
@@ -68,7 +68,8 @@ Public Module Ui
             Dim names() As String = Xdo("search --name . getwindowname %@").Split(ControlChars.Lf)
             If ids.Length = names.Length Then
                 For i As Integer = 0 To ids.Length - 1
-                    If names(i).Trim() = name Then Return ids(i).Trim()
+                    Dim n As String = names(i).Trim()
+                    If n = name OrElse (name.StartsWith("*") AndAlso n.EndsWith(name.Substring(1))) Then Return ids(i).Trim()
                 Next
             End If
             Threading.Thread.Sleep(300)
@@ -97,7 +98,7 @@ Public Module Ui
 
     ' The review window of work002 and work003 (client coordinates): the list's first item, its
     ' preview's middle, 決定 and キャンセル.
-    Public Const HelperTitle As String = "tif または gif から画像を抽出"
+    Public Const HelperTitle As String = "*から画像を抽出"
     Public Function ReviewWindow(folder As String) As String
         Dim win As String = WaitWindow(HelperTitle)
         Dim until As Date = Now.AddSeconds(30)
@@ -140,6 +141,31 @@ Public Module Ui
         Dim p As Process = Process.Start("convert", String.Join(" ", names) & " " & file)
         p.WaitForExit()
         Assert.That(p.ExitCode, Iz.EqualTo(0), "convert")
+    End Sub
+
+    ''' <summary>A PDF of 300 x 200 pt pages, each drawn by its content stream.</summary>
+    Public Sub SavePdf(file As String, ParamArray contents() As String)
+        Dim objs As New List(Of String) From {"<< /Type /Catalog /Pages 2 0 R >>", ""}
+        Dim kids As New List(Of String)
+        For Each c As String In contents
+            kids.Add((objs.Count + 1) & " 0 R")
+            objs.Add("<< /Type /Page /Parent 2 0 R /MediaBox [0 0 300 200] /Contents " & (objs.Count + 2) & " 0 R >>")
+            objs.Add("<< /Length " & c.Length & " >>" & vbLf & "stream" & vbLf & c & vbLf & "endstream")
+        Next
+        objs(1) = "<< /Type /Pages /Kids [" & String.Join(" ", kids) & "] /Count " & contents.Length & " >>"
+        Dim pdf As New Text.StringBuilder("%PDF-1.4" & vbLf)
+        Dim offsets As New List(Of Integer)
+        For i As Integer = 0 To objs.Count - 1
+            offsets.Add(pdf.Length)
+            pdf.Append((i + 1) & " 0 obj" & vbLf & objs(i) & vbLf & "endobj" & vbLf)
+        Next
+        Dim xref As Integer = pdf.Length
+        pdf.Append("xref" & vbLf & "0 " & (objs.Count + 1) & vbLf & "0000000000 65535 f " & vbLf)
+        For Each o As Integer In offsets
+            pdf.Append(o.ToString("0000000000") & " 00000 n " & vbLf)
+        Next
+        pdf.Append("trailer << /Size " & (objs.Count + 1) & " /Root 1 0 R >>" & vbLf & "startxref" & vbLf & xref & vbLf & "%%EOF" & vbLf)
+        IO.File.WriteAllText(file, pdf.ToString(), Text.Encoding.ASCII)
     End Sub
 
     Public Sub SaveZip(file As String, ParamArray entries() As KeyValuePair(Of String, Bitmap))

@@ -88,6 +88,10 @@ Public Class Form1
         Me.Button1.Enabled = False
         Dim out_temp_file As String = tmp_out_folder + "\" + "1.png"
         filepath = pdf
+#If PDF Then
+        ' work001, built from these files: poppler's pdftoppm renders the pages.
+        add_list(pdf_to_png())
+#Else
         Dim grob As Graphics = Graphics.FromImage(New Bitmap(2100, 1500))
         Dim img As Image = Image.FromFile(filepath)
         ' 総ページ数の取得
@@ -111,6 +115,7 @@ Public Class Form1
         '描画先の破棄
         grob.Dispose()
         add_list(maxPage)
+#End If
 
     End Sub
     Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
