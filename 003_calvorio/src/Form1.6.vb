@@ -607,7 +607,8 @@ set_size:
         With proc
             .StartInfo.FileName = exe_
             ' The format is a leading comma, then file, "true" for a reference card, and folder.
-            .StartInfo.Arguments = "," & fn & "," & zz & "," & out_folder & "\tmp" & Str(i).Trim()
+            ' Mono splits the arguments as a shell does, where a backslash only escapes.
+            .StartInfo.Arguments = ("," & fn & "," & zz & "," & out_folder & "\tmp" & Str(i).Trim()).Replace("\"c, Path.DirectorySeparatorChar)
             SetWindowPos(Me.Handle.ToInt32, -2, 0, 0, 0, 0, 67)
             .Start()
             .WaitForExit()
