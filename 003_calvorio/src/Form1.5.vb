@@ -150,9 +150,8 @@ Partial Friend Class Form1
 
         kai = 4
 
-        ' The form stays disabled until the end. The GoTo quit_de_yo path also reaches the code
-        ' that enables it again.
-        Me.Enabled = False 'この画面のボタンなどをマスク
+        ' The window stays enabled, since a disabled window takes no click and Button10 must stop
+        ' the grading: disp_seikai_set(True) locks the menu for each file.
 
         ProgressBar1.Maximum = groupe_count + 1
         ProgressBar1.Minimum = 0
