@@ -1022,6 +1022,7 @@ Partial Class Form1
         '
         Me.dlgOpen.Filter = "画像・PDF・ZIP(*.bmp;*.jpg;*.jpeg;*.png;*.gif;*.tif;*.tiff;*.pdf;*.zip)|*.bmp;*.jpg;*.jpeg;*.png;*.gif;*.tif;*.tiff;*.pdf;*.zip|すべてのファイル(*.*)|*.*"
         Me.dlgOpen.FileName = ""
+        Me.dlgOpen.RestoreDirectory = True
         '
         'Form1
         '
