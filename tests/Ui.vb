@@ -237,12 +237,12 @@ Public Class Answers
     Implements IDisposable
 
     Private ReadOnly steps As New Queue(Of KeyValuePair(Of Func(Of Form, String, Boolean), Action(Of Form)))
-    Private WithEvents timer As New System.Windows.Forms.Timer With {.Interval = 100}
+    Private WithEvents timer As New System.Windows.Forms.Timer With {.Interval = 20}
     Private last As Form
     ''' <summary>Each message box's text, in order.</summary>
     Public ReadOnly Messages As New List(Of String)
     Public ReadOnly Unexpected As New List(Of String)
-    ''' <summary>Run on every tick while no dialog is open (a click during grading).</summary>
+    ''' <summary>Run on every tick (a click during grading).</summary>
     Public Idle As Action
 
     Public Sub New()
@@ -280,13 +280,13 @@ Public Class Answers
     End Function
 
     Private Sub Tick(sender As Object, e As EventArgs) Handles timer.Tick
-        If last IsNot Nothing AndAlso last.Visible Then Return
-        last = Nothing
+        If Idle IsNot Nothing Then Idle()
         Dim open As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Modal AndAlso f.Visible)
         If open Is Nothing Then
-            If Idle IsNot Nothing Then Idle()
+            last = Nothing
             Return
         End If
+        If open Is last Then Return
         Dim text As String = open.Text
         If open.GetType().Name = "MessageBoxForm" Then
             text = CStr(open.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(open))
