@@ -1,0 +1,47 @@
+''' <summary>
+''' calvorio.exe run as a user runs it, clicked through with xdotool: the jobs that end the
+''' program or need a second one.
+''' </summary>
+<TestFixture>
+Public Class ProcessTests
+
+    <TearDown>
+    Public Sub EndLeft()
+        EndStarted()
+    End Sub
+
+    Private Function StartMain(config As String) As Process
+        Dim p As New Process()
+        p.StartInfo.FileName = "mono"
+        p.StartInfo.Arguments = "calvorio.exe"
+        p.StartInfo.WorkingDirectory = Build
+        p.StartInfo.UseShellExecute = False
+        p.StartInfo.EnvironmentVariables("XDG_CONFIG_HOME") = config
+        p.Start()
+        Started.Add(p)
+        Return p
+    End Function
+
+    <Test>
+    Public Sub C1_C11_ASecondCopyIsRefused_ExitSavesTheSettingsAndRemovesTheEmptyResultsFolder()
+        Dim config As String = NewFolder()
+        Dim results As String = Path.Combine(config, "markunresults")
+        Dim first As Process = StartMain(config)
+        Keys(WaitWindow("ライセンスキー"), "Return")
+        ClickIn(WaitWindow("OK"), 5, 5)
+        ClickIn(WaitWindow("閉じる"), 5, 5)
+        Assert.That(Directory.GetDirectories(results).Length, Iz.EqualTo(1))
+        ' The second copy says that it can't run twice, and ends.
+        Dim second As Process = StartMain(config)
+        ClickIn(WaitWindow("OK"), 5, 5)
+        Assert.That(Finish(second, 30), Iz.EqualTo(0))
+        Assert.That(Directory.GetDirectories(results).Length, Iz.EqualTo(1), "the second copy made no folder")
+        Assert.That(first.HasExited, Iz.False)
+        ' 終了, then OK in "プログラムを終了します。"
+        ClickIn(WaitWindow("終了"), 5, 5)
+        ClickIn(WaitWindow("OK"), 5, 5)
+        Assert.That(Finish(first, 30), Iz.EqualTo(0))
+        Assert.That(Directory.GetDirectories(results), Iz.Empty, "this run's empty folder")
+        Assert.That(File.ReadAllLines(Path.Combine(config, "markuninfo", "markuninfo.txt")), Iz.EqualTo({config & "\markunresults", "False"}))
+    End Sub
+End Class
