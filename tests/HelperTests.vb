@@ -69,16 +69,6 @@ Public Class HelperTests
     End Sub
 
     <Test>
-    Public Sub W3_4_CancelLeavesTheMarker()
-        Dim zipFile As String = Zip(Entry("a.png", Solid(40, 30, Color.White)))
-        Dim p As Process = StartHelper("work003.exe", "," & zipFile & ",true," & outDir)
-        ClickIn(ReviewWindow(outDir), 759, 568)
-        Keys(WaitWindow("work003"), "Return")
-        Assert.That(Finish(p), Iz.EqualTo(0))
-        Assert.That(Listed(), Iz.EqualTo({"9999999999"}))
-    End Sub
-
-    <Test>
     Public Sub W3_5_W2_4_LeaveAtOnceOnWrongArgumentsOrASecondCopy()
         Dim zipFile As String = Zip(Entry("a.png", Solid(40, 30, Color.White)))
         Assert.That(Finish(StartHelper("work003.exe", "," & zipFile & ",false"), 20), Iz.EqualTo(0))
@@ -97,43 +87,28 @@ Public Class HelperTests
         Next
     End Sub
 
-    <Test>
-    Public Sub W2_1_SavesEveryPageAsPngAndListsThem()
-        Dim code As Integer = Finish(StartHelper("work002.exe", "," & Tif() & ",false," & outDir))
-        Assert.That(code, Iz.EqualTo(2))
-        Assert.That(Listed(), Iz.EqualTo({outDir & "\1.png", outDir & "\2.png"}))
-        Using page2 As New Bitmap(Path.Combine(outDir, "2.png"))
-            Assert.That(page2.GetPixel(150, 100).ToArgb(), Iz.EqualTo(Color.Blue.ToArgb()))
-        End Using
-    End Sub
-
-    <Test>
-    Public Sub W2_2_ReviewPreviewsAndReturnsTheChosenPage()
-        Dim p As Process = StartHelper("work002.exe", "," & Tif() & ",true," & outDir)
-        ChooseInHelper(outDir, "Down", TifList, TifPreview, Color.Blue)
-        Assert.That(Finish(p), Iz.EqualTo(2))
-        Assert.That(Listed(), Iz.EqualTo({outDir & "\2.png"}))
-    End Sub
-
-    <Test>
-    Public Sub W2_3_CancelLeavesTheMarker()
-        Dim p As Process = StartHelper("work002.exe", "," & Tif() & ",true," & outDir)
-        ClickIn(ReviewWindow(outDir), 759, 568)
-        Keys(WaitWindow("work002"), "Return")
-        Assert.That(Finish(p), Iz.EqualTo(0))
-        Assert.That(Listed(), Iz.EqualTo({"9999999999"}))
-    End Sub
-
     Private Function Pdf() As String
         Dim file As String = Path.Combine(dir, "two pages.pdf")
         SavePdf(file, "0 0 0 rg 10 10 50 50 re f", "0 0 1 rg 0 0 300 200 re f")
         Return file
     End Function
 
-    <Test>
-    Public Sub W1_1_RendersEveryPageAsPngAndListsThem()
+    ''' <summary>Two images or pages, white then blue, in what the helper reads.</summary>
+    Private Function Input(helper As String) As String
+        Select Case helper
+            Case "work003.exe"
+                Return Zip(Entry("a.png", Solid(40, 30, Color.White)), Entry("b.png", Solid(40, 30, Color.Blue)))
+            Case "work002.exe"
+                Return Tif()
+            Case Else
+                Return Pdf()
+        End Select
+    End Function
+
+    <TestCase("work002.exe"), TestCase("work001.exe")>
+    Public Sub W2_1_W1_1_SaveEveryPageAsPngAndListThem(helper As String)
         File.WriteAllText(Path.Combine(outDir, "old.txt"), "left over")
-        Dim code As Integer = Finish(StartHelper("work001.exe", "," & Pdf() & ",false," & outDir))
+        Dim code As Integer = Finish(StartHelper(helper, "," & Input(helper) & ",false," & outDir))
         Assert.That(code, Iz.EqualTo(2))
         Assert.That(Listed(), Iz.EqualTo({outDir & "\1.png", outDir & "\2.png"}))
         Assert.That(Directory.GetFiles(outDir).Select(Function(f) Path.GetFileName(f)), Iz.EquivalentTo({"1.png", "2.png", "dest_files.txt"}))
@@ -142,19 +117,19 @@ Public Class HelperTests
         End Using
     End Sub
 
-    <Test>
-    Public Sub W1_2_ReviewPreviewsAndReturnsTheChosenPage()
-        Dim p As Process = StartHelper("work001.exe", "," & Pdf() & ",true," & outDir)
+    <TestCase("work002.exe"), TestCase("work001.exe")>
+    Public Sub W2_2_W1_2_ReviewPreviewsAndReturnsTheChosenPage(helper As String)
+        Dim p As Process = StartHelper(helper, "," & Input(helper) & ",true," & outDir)
         ChooseInHelper(outDir, "Down", TifList, TifPreview, Color.Blue)
         Assert.That(Finish(p), Iz.EqualTo(2))
         Assert.That(Listed(), Iz.EqualTo({outDir & "\2.png"}))
     End Sub
 
-    <Test>
-    Public Sub W1_3_CancelLeavesTheMarker()
-        Dim p As Process = StartHelper("work001.exe", "," & Pdf() & ",true," & outDir)
+    <TestCase("work003.exe"), TestCase("work002.exe"), TestCase("work001.exe")>
+    Public Sub W3_4_W2_3_W1_3_CancelLeavesTheMarker(helper As String)
+        Dim p As Process = StartHelper(helper, "," & Input(helper) & ",true," & outDir)
         ClickIn(ReviewWindow(outDir), 759, 568)
-        Keys(WaitWindow("work001"), "Return")
+        Keys(WaitWindow(Path.GetFileNameWithoutExtension(helper)), "Return")
         Assert.That(Finish(p), Iz.EqualTo(0))
         Assert.That(Listed(), Iz.EqualTo({"9999999999"}))
     End Sub
