@@ -157,7 +157,7 @@ Public Class MainWindowTests
     End Sub
 
     <Test, Order(4)>
-    Public Sub C3_TifAndZipGoThroughTheHelpersReviewWindow()
+    Public Sub C3_TifZipAndPdfGoThroughTheHelpersReviewWindow()
         Dim sheetBmp As Bitmap = Sheet(model)
         Dim tif As String = Path.Combine(dir, "pages.tif")
         SaveTif(tif, Solid(300, 200, Color.White), sheetBmp)
@@ -171,6 +171,13 @@ Public Class MainWindowTests
         Load(zip, New Answers().Message("破棄します", "Yes"))
         pick.Wait()
         Assert.That(main.pctSource.Image.Size, Iz.EqualTo(sheetBmp.Size), "the ZIP's first image")
+        Dim pdf As String = Path.Combine(dir, "pages.pdf")
+        SavePdf(pdf, "0 0 0 rg 10 10 50 50 re f", "0 0 1 rg 0 0 300 200 re f")
+        pick = Task.Run(Sub() ChooseInHelper(Workspace, "Down", TifList, TifPreview))
+        Load(pdf, New Answers().Message("破棄します", "Yes"))
+        pick.Wait()
+        Dim page As Bitmap = CType(main.pctSource.Image, Bitmap)
+        Assert.That(page.GetPixel(page.Width \ 2, page.Height \ 2).ToArgb(), Iz.EqualTo(Color.Blue.ToArgb()), "the PDF's page 2")
     End Sub
 
     <Test, Order(5)>
