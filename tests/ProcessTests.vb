@@ -23,12 +23,13 @@ Public Class ProcessTests
     End Function
 
     <Test>
-    Public Sub C1_C11_ASecondCopyIsRefused_ExitSavesTheSettingsAndRemovesTheEmptyResultsFolder()
+    Public Sub C1_C11_ASecondCopyIsRefused_ExitSavesTheSettings_TheNextStartRestoresThem()
         Dim config As String = NewFolder()
         Dim results As String = Path.Combine(config, "markunresults")
         Dim first As Process = StartMain(config)
         Keys(WaitWindow("ライセンスキー"), "Return")
         ClickIn(WaitWindow("OK"), 5, 5)
+        ClickIn(WaitWindow("次回から起動時にこの画面を表示しない"), 5, 5)
         ClickIn(WaitWindow("閉じる"), 5, 5)
         Assert.That(Directory.GetDirectories(results).Length, Iz.EqualTo(1))
         ' The second copy says that it can't run twice, and ends.
@@ -43,6 +44,16 @@ Public Class ProcessTests
         ClickIn(WaitWindow("OK"), 5, 5)
         Finish(first, 30)
         Assert.That(Directory.GetDirectories(results), Iz.Empty, "this run's empty folder")
-        Assert.That(File.ReadAllLines(Path.Combine(config, "markuninfo", "markuninfo.txt")), Iz.EqualTo({config & "\markunresults", "False"}))
+        Assert.That(File.ReadAllLines(Path.Combine(config, "markuninfo", "markuninfo.txt")), Iz.EqualTo({config & "\markunresults", "True"}))
+        ' Started again: the saved "don't show" keeps the settings window away, so the main window
+        ' takes the click on 終了 at once.
+        Dim again As Process = StartMain(config)
+        Keys(WaitWindow("ライセンスキー"), "Return")
+        ' The saving place is kept when its first two characters name a folder (a drive on Windows).
+        Dim saved As String = WaitWindow("OK", 5, False)
+        If saved IsNot Nothing Then ClickIn(saved, 5, 5)
+        ClickIn(WaitWindow("終了"), 5, 5)
+        ClickIn(WaitWindow("OK"), 5, 5)
+        Finish(again, 30)
     End Sub
 End Class

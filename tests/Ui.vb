@@ -58,10 +58,10 @@ Public Module Ui
     End Function
 
     ''' <summary>
-    ''' The first window named so ("*END": whose name ends so), waited for. xdotool's own search matches no name beyond ASCII,
+    ''' The first window named so ("*END": whose name ends so), waited for (Nothing when not required). xdotool's own search matches no name beyond ASCII,
     ''' so the names are compared here.
     ''' </summary>
-    Public Function WaitWindow(name As String, Optional seconds As Integer = 30) As String
+    Public Function WaitWindow(name As String, Optional seconds As Integer = 30, Optional required As Boolean = True) As String
         Dim until As Date = Now.AddSeconds(seconds)
         Do
             Dim ids() As String = Xdo("search --name .").Split(ControlChars.Lf)
@@ -74,7 +74,7 @@ Public Module Ui
             End If
             Threading.Thread.Sleep(300)
         Loop While Now < until
-        Assert.Fail("no window " & name)
+        If required Then Assert.Fail("no window " & name)
         Return Nothing
     End Function
 
