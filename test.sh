@@ -8,7 +8,7 @@ export MONO_IOMAP=all
 packages=$(dotnet nuget locals global-packages --list | sed 's/^global-packages: //')
 log=$(mktemp)
 status=0
-xvfb-run -a -s "-screen 0 1600x1000x24" mono "$packages/nunit.consolerunner/3.22.0/tools/nunit3-console.exe" \
+xvfb-run -a -s "-screen 0 1600x1000x24 -noreset" mono "$packages/nunit.consolerunner/3.22.0/tools/nunit3-console.exe" \
     tests/bin/Debug/net48/calvorio.Tests.dll --inprocess --noresult "$@" | tee "$log" || status=$?
 # The closing line in the plain form: N passed, N failed
 sed -n 's/^ *Test Count: [0-9]*, Passed: \([0-9]*\), Failed: \([0-9]*\).*/\1 passed, \2 failed/p' "$log" | tail -1
