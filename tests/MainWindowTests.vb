@@ -234,11 +234,7 @@ Public Class MainWindowTests
 
     <Test, Order(7)>
     Public Sub C4_APictureThatIsNotASheetGivesTheMessageAndTheMenuBack()
-        Dim photo As Bitmap = Solid(800, 600, Color.White)
-        Using g As Graphics = Graphics.FromImage(photo)
-            g.FillEllipse(Brushes.DarkGray, 250, 150, 300, 300)
-        End Using
-        Load(SavePng(photo, dir, "photo.png"), New Answers().Message("破棄します", "Yes"))
+        Load(SavePng(NotASheet(), dir, "photo.png"), New Answers().Message("破棄します", "Yes"))
         Using a As New Answers()
             a.Message("用紙の情報が正しく得られません", "OK")
             main.Button1.PerformClick()
@@ -315,11 +311,7 @@ Public Class MainWindowTests
 
     <Test, Order(10)>
     Public Sub C7_AnUnreadableSheetGoesToTheErrorLogAndTheList()
-        Dim photo As Bitmap = Solid(800, 600, Color.White)
-        Using g As Graphics = Graphics.FromImage(photo)
-            g.FillEllipse(Brushes.DarkGray, 250, 150, 300, 300)
-        End Using
-        Dim file As String = SavePng(photo, dir, "photo.png")
+        Dim file As String = SavePng(NotASheet(), dir, "photo.png")
         Dim done As Answers = Grade({file})
         Assert.That(done.Messages.Last(), Does.Contain("err_log.csv"))
         Assert.That(ResultLines("err_log.csv"), Iz.EqualTo({file & " が読み取れません"}))

@@ -214,6 +214,15 @@ Public Module Ui
         Return bmp
     End Function
 
+    ''' <summary>A picture that is not a sheet: a grey disc on white.</summary>
+    Public Function NotASheet() As Bitmap
+        Dim photo As Bitmap = Solid(800, 600, Color.White)
+        Using g As Graphics = Graphics.FromImage(photo)
+            g.FillEllipse(Brushes.DarkGray, 250, 150, 300, 300)
+        End Using
+        Return photo
+    End Function
+
     ''' <summary>The ListBox1 row that Sheet's answer column gives: one character a block column.</summary>
     Public Function Row(col As Integer) As String
         Dim s As New String("0"c, BlockEnd - BlockStart + 1)
