@@ -49,11 +49,24 @@ Public Class ProcessTests
         ' takes the click on 終了 at once.
         Dim again As Process = StartMain(config)
         Keys(WaitWindow("ライセンスキー"), "Return")
-        ' The saving place is kept when its first two characters name a folder (a drive on Windows).
-        Dim saved As String = WaitWindow("OK", 5, False)
-        If saved IsNot Nothing Then ClickIn(saved, 5, 5)
         ClickIn(WaitWindow("終了"), 5, 5)
         ClickIn(WaitWindow("OK"), 5, 5)
         Finish(again, 30)
+    End Sub
+
+    <Test>
+    Public Sub C1_TheSavedPlaceHoldsThisRunsResults()
+        Dim config As String = NewFolder()
+        Dim place As String = NewFolder()
+        Directory.CreateDirectory(Path.Combine(config, "markuninfo"))
+        File.WriteAllLines(Path.Combine(config, "markuninfo", "markuninfo.txt"), {place, "False"})
+        StartMain(config)
+        Keys(WaitWindow("ライセンスキー"), "Return")
+        ' Form3 comes after the message "…を保存場所に設定しました。" would have, and nothing answers it.
+        WaitWindow("閉じる")
+        Dim runs() As String = Directory.GetDirectories(place)
+        Assert.That(runs.Length, Iz.EqualTo(1))
+        Assert.That(Path.GetFileName(runs(0)), Does.StartWith(Format(Now, "yyyyMMdd_")))
+        Assert.That(Directory.Exists(Path.Combine(config, "markunresults")), Iz.False)
     End Sub
 End Class

@@ -305,9 +305,10 @@ L2:
 
         savingfolder_back = RTrim(LTrim(Form3.TextBox2.Text))
 
-        ' Only the drive is tested, e.g. "D:\results" gives "D:". If that drive is missing, the
-        ' default results folder is used.
-        chkstr = Strings.Left(savingfolder_back, 2)
+        ' Only the root of the saving place is tested: "D:\" for "D:\results", "/" for
+        ' "/home/me/results". If that root is missing or nothing is set, the default results
+        ' folder is used.
+        chkstr = If(savingfolder_back = "", "", Path.GetPathRoot(savingfolder_back))
         If Directory.Exists(chkstr) = False Then
             savingfolder_back = "未設定"
         End If
