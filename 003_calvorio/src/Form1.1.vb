@@ -281,15 +281,20 @@ Partial Friend Class Form1
         tyudan_flg = True
     End Sub
 
-    ''' <summary>
-    ''' A user's choice goes to ComboBox2; a change that ComboBox2's handler made is skipped.
-    ''' </summary>
     Private Sub ComboBox1_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBox1.SelectedIndexChanged
+        paper_chosen(ComboBox1.SelectedIndex)
+    End Sub
+
+    ''' <summary>
+    ''' A user's choice in ComboBox1 or Form3.ComboBox3 goes to ComboBox2; a change that
+    ''' ComboBox2's handler made is skipped.
+    ''' </summary>
+    Friend Sub paper_chosen(ByVal index As Integer)
         If cmbo_path Then
             cmbo_path = False
             Exit Sub
         End If
-        ComboBox2.SelectedIndex = ComboBox1.SelectedIndex
+        ComboBox2.SelectedIndex = index
         cmbo_path = False
     End Sub
 End Class

@@ -14,15 +14,7 @@ Public Class Form3
         Me.Close()
     End Sub
 
-    ''' <summary>
-    ''' A user's choice goes to Form1.ComboBox2; a change that its handler made is skipped.
-    ''' </summary>
     Private Sub ComboBox3_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBox3.SelectedIndexChanged
-        If Form1.cmbo_path Then
-            Form1.cmbo_path = False
-            Exit Sub
-        End If
-        Form1.ComboBox2.SelectedIndex = ComboBox3.SelectedIndex
-        Form1.cmbo_path = False
+        Form1.paper_chosen(ComboBox3.SelectedIndex)
     End Sub
 End Class
