@@ -59,8 +59,7 @@ Public Class HelperTests
 
     <Test>
     Public Sub W3_3_ReviewPreviewsAndReturnsTheChosenImage()
-        Dim zipFile As String = Zip(Entry("a.png", Solid(40, 30, Color.White)), Entry("b.png", Solid(40, 30, Color.Blue)))
-        Dim p As Process = StartHelper("work003.exe", "," & zipFile & ",true," & outDir)
+        Dim p As Process = StartHelper("work003.exe", "," & Input("work003.exe") & ",true," & outDir)
         ' 再実行 (Button5) extracts again: the list still holds each image once.
         ClickIn(ReviewWindow(outDir), 117, 576)
         ChooseInHelper(outDir, "End", ZipList, ZipPreview, Color.Blue)
