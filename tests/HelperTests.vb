@@ -40,7 +40,7 @@ Public Class HelperTests
     Public Sub W3_1_ExtractsEveryImageIntoTheFolderAndListsThem()
         File.WriteAllText(Path.Combine(outDir, "old.txt"), "left over")
         Dim zipFile As String = Zip(Entry("a.png", Solid(40, 30, Color.Red)), Entry("sub/b.png", Solid(40, 30, Color.Blue)),
-                                    Entry("notes.txt", Nothing), Entry("..\evil.png", Solid(40, 30, Color.Red)))
+                                    Entry("notes.txt", Nothing), Entry("..\evil.png", Solid(40, 30, Color.Red)), Entry("ab", Nothing))
         Dim code As Integer = Finish(StartHelper("work003.exe", "," & zipFile & ",false," & outDir))
         Assert.That(code, Iz.EqualTo(2))
         Assert.That(Directory.GetFiles(outDir).Select(Function(f) Path.GetFileName(f)), Iz.EquivalentTo({"a.png", "sub-b.png", "dest_files.txt"}))
@@ -65,6 +65,15 @@ Public Class HelperTests
         ChooseInHelper(outDir, "End", ZipList, ZipPreview, Color.Blue)
         Assert.That(Finish(p), Iz.EqualTo(2))
         Assert.That(Listed(), Iz.EqualTo({outDir & "\b.png"}))
+        ' 決定 while a long extraction still runs ends it there.
+        Dim many As String = Path.Combine(dir, "many.zip")
+        Dim tiny As Bitmap = Solid(4, 4, Color.White)
+        SaveZip(many, Enumerable.Range(1, 3000).Select(Function(i) Entry(i & ".png", tiny)).ToArray())
+        p = StartHelper("work003.exe", "," & many & ",true," & outDir)
+        ChooseInHelper(outDir, "", New Point(ZipList.X, ZipList.Y + 12), ZipPreview)
+        Assert.That(Finish(p), Iz.EqualTo(2))
+        Assert.That(Listed(), Iz.EqualTo({outDir & "\2.png"}))
+        Assert.That(Directory.GetFiles(outDir).Length, Iz.LessThan(3001), "stopped before the last image")
     End Sub
 
     <Test>

@@ -104,15 +104,17 @@ Public Class Form1
             Panel1.Show()
         End If
 
+        ' An archive that can't be opened or read ends the extraction like an empty one.
+        On Error GoTo zip_end
         Using archive As ZipArchive = ZipFile.OpenRead(pdf)
             For Each entry As ZipArchiveEntry In archive.Entries
                 If cancel_flg Then
                     Exit For
                 End If
                 If Len(entry.Name) > 0 Then
-                    ' Takes the last four characters, which is why "jpeg" and "tiff" appear
-                    ' without a dot.
-                    Dim extension As String = entry.Name.Substring(Len(entry.Name) - 4).ToLower.Trim
+                    ' Takes the last four characters (the whole name when shorter), which is why
+                    ' "jpeg" and "tiff" appear without a dot.
+                    Dim extension As String = entry.Name.Substring(Math.Max(0, Len(entry.Name) - 4)).ToLower.Trim
                     ' 画像ファイル以外は解凍しない
                     If extension <> ".jpg" And extension <> "jpeg" And extension <> ".png" And
                             extension <> ".tif" And extension <> "tiff" And extension <> ".gif" And extension <> ".bmp" Then
@@ -137,15 +139,19 @@ Public Class Form1
                         Path.GetFileName(zipName)
                         myEntry.ExtractToFile(destPath, True)
                     End If
+                    im_cnt += 1
+                    Label2.Text = im_cnt
                 End If
-                im_cnt += 1
-                Label2.Text = im_cnt
                 ' Lets a Button3 click set cancel_flg while the loop runs.
                 Windows.Forms.Application.DoEvents()
             Next
         End Using
 
+zip_end:
         FileClose()
+        ' 決定 or キャンセル closed the window while the loop ran: the program ends here, with the
+        ' exit code they set (under Mono, a window closed inside DoEvents leaves its loop running).
+        If Me.IsDisposed Then Environment.Exit(Environment.ExitCode)
         On Error Resume Next
         If ListBox1.Items.Count = 0 Then
             IO.File.Delete(out_file)
@@ -158,19 +164,25 @@ Public Class Form1
         End If
     End Sub
     Public Shared Function CreateImage(ByVal filename As String) As System.Drawing.Image
-        Dim fs As New System.IO.FileStream(filename, System.IO.FileMode.Open, System.IO.FileAccess.Read)
+        ' The image reads its stream for as long as it lives, so the stream stays open: a
+        ' MemoryStream of the file's bytes, which holds no file.
+        Dim fs As New System.IO.MemoryStream(System.IO.File.ReadAllBytes(filename))
         Dim img As System.Drawing.Image = System.Drawing.Image.FromStream(fs)
-        fs.Close()
         Return img
     End Function
 
     Private Sub ListBox1_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ListBox1.SelectedIndexChanged
         Dim tgt_file As String = ListBox1.SelectedItem.Trim.Replace("\", "-")
+        If Me.PictureBox1.Image IsNot Nothing Then Me.PictureBox1.Image.Dispose()
         Me.PictureBox1.Image = CreateImage(tmp_out_folder & "\" & tgt_file)
     End Sub
 
     Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
         Dim out_file As String = tmp_out_folder & "\dest_files.txt"
+        ' With no image chosen there is nothing to hand back yet.
+        If ListBox1.SelectedIndex < 0 Then Exit Sub
+        ' A running extraction stops at its next entry, before it writes to the list again.
+        cancel_flg = True
 
         ' Closes every open file number before number 1 is reused.
         FileClose()
@@ -189,6 +201,7 @@ Public Class Form1
                   "「はい」をクリックすると抽出した画像を破棄して、マーくんのメニューに戻ります。" & vbCrLf &
                   "「いいえ」で継続します。", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
             Dim out_file As String = tmp_out_folder & "\dest_files.txt"
+            cancel_flg = True
 
             FileClose()
             FileOpen(1, out_file, OpenMode.Output)
