@@ -110,24 +110,24 @@ Public Class Form1
     Public Shared Function CreateImage(ByVal filename As String) As _
         System.Drawing.Image
 
-        Dim fs As New System.IO.FileStream( _
-          filename, _
-          System.IO.FileMode.Open, _
-          System.IO.FileAccess.Read)
+        ' The image reads its stream for as long as it lives, so the stream stays open: a
+        ' MemoryStream of the file's bytes, which holds no file.
+        Dim fs As New System.IO.MemoryStream( _
+          System.IO.File.ReadAllBytes(filename))
 
 
         Dim img As System.Drawing.Image = _
           System.Drawing.Image.FromStream(fs)
 
 
-        fs.Close()
         Return img
     End Function
 
 
     Private Sub ListBox1_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ListBox1.SelectedIndexChanged
         ' The selected index plus one gives the file name, so the list order must match the page
-        ' numbers.
+        ' numbers. The page shown before is released.
+        If Me.PictureBox1.Image IsNot Nothing Then Me.PictureBox1.Image.Dispose()
         Me.PictureBox1.Image = CreateImage(tmp_out_folder + "\" + Str(Me.ListBox1.SelectedIndex + 1).Trim + ".png")
 
     End Sub
