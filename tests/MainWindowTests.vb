@@ -152,7 +152,13 @@ Public Class MainWindowTests
         Assert.That(main.TextBox6.Text, Iz.EqualTo("30"), "by hand")
         Assert.That(Val(main.Label40.Text), Iz.EqualTo(51).Within(1), "not measured")
         main.CheckBox1.Checked = True
-        Load(file, New Answers().Message("破棄します", "Yes"))
+        ' A dark band in the top margin, across the first samples: white is the brightest ones.
+        Dim banded As Bitmap = Sheet(model)
+        Using g As Graphics = Graphics.FromImage(banded)
+            g.FillRectangle(Brushes.Black, 0, 0, 600, 40)
+        End Using
+        Load(SavePng(banded, dir, "banded.png"), New Answers().Message("破棄します", "Yes"))
+        Assert.That(main.Label39.Text, Iz.EqualTo("255"), "white")
         Assert.That(main.TextBox6.Text, Iz.EqualTo("50"))
     End Sub
 
@@ -287,6 +293,8 @@ Public Class MainWindowTests
     Public Sub C7_GradesSheetsIntoTheCsvFilesTheMarkedImagesAndTheGrids()
         Dim a As String = SavePng(Sheet(model, "12345"), dir, "A.png")
         Dim b As String = SavePng(Sheet(answersB, "98760"), dir, "B.png")
+        ' The results folder is made again when it is gone.
+        Directory.Delete(Results, True)
         Dim done As Answers = Grade({a, b})
         Assert.That(done.Messages.Last(), Does.Contain("採点結果.csv").And.Contain("分析データ.csv"))
         Assert.That(ResultLines("採点結果.csv"), Iz.EqualTo({" ,配点→, 1, 1, 1, 1, 1,",

@@ -56,9 +56,10 @@ Partial Friend Class Form1
     End Function
 
     Public Shared Function CreateImage(ByVal filename As String) As System.Drawing.Image
-        Dim fs As New System.IO.FileStream(filename, System.IO.FileMode.Open, System.IO.FileAccess.Read)
+        ' The image reads its stream for as long as it lives, so the stream stays open: a
+        ' MemoryStream of the file's bytes, which holds no file.
+        Dim fs As New System.IO.MemoryStream(System.IO.File.ReadAllBytes(filename))
         Dim img As System.Drawing.Image = System.Drawing.Image.FromStream(fs)
-        fs.Close()
         Return img
     End Function
 

@@ -96,7 +96,7 @@ Partial Friend Class Form1
             Else
                 err_log_flg = True
                 cnt = 5
-
+                GoTo no_corner
             End If
 
 
@@ -195,7 +195,7 @@ Partial Friend Class Form1
             Else
                 err_log_flg = True
                 cnt = 5
-
+                GoTo no_corner
 
             End If
 
@@ -282,9 +282,11 @@ Partial Friend Class Form1
             End If
             Erase LCB
         End If
+        ' Without corners the paper type is not sampled: the loop below finds no corners either.
+no_corner:
         Dim bb As Boolean
         bb = False : cnt = 0
-        ' cnt counts attempts. A failed get_angle_new sets it to 5 so the message path runs at
+        ' cnt counts attempts. A failed get_angle_new (-1) sets it to 5 so the message path runs at
         ' once. Otherwise each non-upright result turns the image a quarter, and the loop gives up
         ' after six turns, which is more than the four orientations.
         Do While bb = False
@@ -543,8 +545,9 @@ L0:
                 bb(1) = intercept
                 ux = 1
                 uy = slope
-                ux = 1 / Math.Sqrt(ux * ux + uy * uy)
-                uy = uy / Math.Sqrt(ux * ux + uy * uy)
+                ' u is the unit vector (1, slope)/sqrt(slope^2+1).
+                ux = 1 / Math.Sqrt(slope * slope + 1)
+                uy = slope / Math.Sqrt(slope * slope + 1)
             Case 2
                 For ii = 0 To 99
                     For jj = ii + 1 To 100
@@ -797,6 +800,7 @@ L0:
             Dim new_bmp As New Bitmap(img.Width, img.Height, System.Drawing.Imaging.PixelFormat.Format24bppRgb)
             g = Graphics.FromImage(new_bmp)
             g.DrawImage(img, rect)
+            g.Dispose()
             pctSource.Image = new_bmp
             pctSource.Refresh()
         Else

@@ -112,9 +112,9 @@ Partial Friend Class Form1
                 col(100 + i) = gray
             Next
 
-            ' Sorts only col(101..200), descending. The average below reads col(1..80), the first
-            ' 80 samples of the horizontal scan in sample order.
-            For i As Integer = 101 To 200
+            ' Sorts all 200 samples descending, so the average below reads col(1..80), the 80
+            ' brightest of both scans.
+            For i As Integer = 1 To 200
                 For j As Integer = i + 1 To 200
                     Dim c As Integer = col(i)
                     If c < col(j) Then
@@ -283,10 +283,10 @@ pass:
 
         wrk = ""
         b = Path.GetFileName(seikaifilenam)
-        ' Adds leading underscores until no file with that name exists, so "_(読取り前の正解)a.bmp"
-        ' follows "(読取り前の正解)a.bmp". The test uses the source extension.
+        ' Adds leading underscores until no file with that name exists, so "_(読取り前の正解)a.jpg"
+        ' follows "(読取り前の正解)a.jpg". The test uses the saved copy's extension, .jpg.
         Do
-            If File.Exists(Form3.Label1.Text + "\" + wrk + "(読取り前の正解)" + b) = False Then
+            If File.Exists(Path.ChangeExtension(Form3.Label1.Text + "\" + wrk + "(読取り前の正解)" + b, "jpg")) = False Then
                 Exit Do
             End If
             wrk = wrk + "_"
@@ -337,7 +337,7 @@ pass:
         wrk = ""
 
         Do
-            If File.Exists(Form3.Label1.Text + "\" + wrk + "(読取り済みの正解)" + fnam) = False Then
+            If File.Exists(Path.ChangeExtension(Form3.Label1.Text + "\" + wrk + "(読取り済みの正解)" + fnam, "jpg")) = False Then
                 Exit Do
             End If
             wrk = wrk + "_"
@@ -584,6 +584,9 @@ ERR_:
 
         h = ratio * PictureBox1.Width
         g.DrawString("|", f1, br, h - 3, hei)
+        f.Dispose()
+        f1.Dispose()
+        br.Dispose()
 
         For i = 0 To max_col_val
 
@@ -892,6 +895,7 @@ pass_:
 
         Dim fnam_tmp As New RectangleF(0, 0, ratio * srcImg.Width, ratio * srcImg.Height)
         destG.DrawImage(srcImg, fnam_tmp)
+        destG.Dispose()
 
         pctSource.Image = dstImg
 

@@ -274,6 +274,8 @@ Partial Friend Class Form1
 
 
                 ProgressBar1.Value = 0
+                ' The previous page's drawing surface is released before this page gets one.
+                If gr2 IsNot Nothing Then gr2.Dispose()
                 gr2 = Graphics.FromImage(bmp)
                 get_def_black()
                 kai = 6
@@ -361,6 +363,7 @@ Partial Friend Class Form1
                 bmp = New System.Drawing.Bitmap(pctSource.Image)
                 flg = True
 
+                gr2.Dispose()
                 gr2 = Graphics.FromImage(bmp)
 
                 kekka_su = kekka_su + 1
@@ -953,12 +956,13 @@ Partial Friend Class Form1
                 ten_deta(0) = ""
                 FileClose(1)
 
-                FileOpen(1, f_path, OpenMode.Append)
-
+                ' The results folder is made first when it is gone, so the CSV can be opened in it.
                 syori_mei = Form3.Label1.Text
                 If Dir(syori_mei, FileAttribute.Directory) = "" Then
                     MkDir(syori_mei)
                 End If
+
+                FileOpen(1, f_path, OpenMode.Append)
 
                 ' The point-value header line is written only for the first page of the first file
                 ' in this run.
@@ -1089,7 +1093,7 @@ Partial Friend Class Form1
                 ' After a point-value change, a "/" separator row, a renumbered header row and a
                 ' new point row are added before the next result.
                 If groupe_cng Then
-                    If LL < groupe_count + 3 Then
+                    If LL < groupe_count + 5 Then
 
                         Form5.DataGridView1.ColumnCount = groupe_count + 5
 
@@ -1130,8 +1134,10 @@ Partial Friend Class Form1
                         hyou_deta(LL + 1) = ss
                     Next LL
 
-                    hyou_deta(groupe_count + 1) = ""
+                    ' The cells after the points (file name and score in the header row) stay empty.
                     hyou_deta(groupe_count + 2) = ""
+                    hyou_deta(groupe_count + 3) = ""
+                    hyou_deta(groupe_count + 4) = ""
 
                     Form5.DataGridView1.Rows.Add(hyou_deta)
                     Form5.DataGridView2.Rows.Add(hyou_deta)

@@ -293,6 +293,8 @@ Partial Friend Class Form1
 rtn:
         Exit Function
 err_rtn:
+        ' A failure (no corners, or an error while measuring) returns -1: read_seikai's "not a sheet".
+        get_angle_new = -1
         get_angle_flg = False
         Resume rtn
     End Function
@@ -328,7 +330,7 @@ err_rtn:
         k = 0 : chk_x = 0.0
         ' The probe starts 0.3 of a column left of the grid. A dark strip there returns -1.
         syoki_x = corner_x(2) - 0.3 * dx
-        y_ = (syoki_x - corner_x(2)) * uuy(2) / dy + corner_y(2) + 1
+        y_ = (syoki_x - corner_x(2)) * uuy(2) / dx + corner_y(2) + 1
         syoki_y_sa = 0
         For x_ = 1 To dy
             ' vvy(2) is the per-row step toward corner 1, so the samples climb one row height from
@@ -347,7 +349,7 @@ err_rtn:
         Do
             Do While syoki_y_sa <= syoki_miss_limit And syoki_x < (corner_x(3) + dx / 3)
                 syoki_x = syoki_x + 1
-                y_ = (syoki_x - corner_x(2)) * uuy(2) / dy + corner_y(2) + 1
+                y_ = (syoki_x - corner_x(2)) * uuy(2) / dx + corner_y(2) + 1
                 syoki_y_sa = 0
                 For x_ = 1 To dy
                     pix_y = y_ + x_ * vvy(2) / dy
@@ -362,7 +364,7 @@ err_rtn:
             x1 = syoki_x
             Do While syoki_y_sa > syoki_miss_limit And syoki_x < (corner_x(3) + dx / 3)
                 syoki_x = syoki_x + 1
-                y_ = (syoki_x - corner_x(2)) * uuy(2) / dy + corner_y(2) + 1
+                y_ = (syoki_x - corner_x(2)) * uuy(2) / dx + corner_y(2) + 1
                 syoki_y_sa = 0
                 For x_ = 1 To dy
                     pix_y = y_ + x_ * vvy(2) / dy
