@@ -548,11 +548,10 @@ set_size:
     Private Function multiimage_to_img(pdf_file_path As String, seikai_or_not As Boolean, ByVal file_syu As String) As Integer
         Dim proc As New System.Diagnostics.Process()
         Dim lret, i As Integer
-        Dim fp1 As Integer
         lret = 0
         Dim cur As Integer = 0
         Dim zz As String = "false"
-        Dim fp As Integer : Dim fn As String
+        Dim fn As String
         If seikai_or_not Then
             zz = "true"
         End If

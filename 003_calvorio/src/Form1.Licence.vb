@@ -1,5 +1,4 @@
 Imports System.Runtime.InteropServices
-Imports BetterFolderBrowserNS
 Imports System.IO
 Imports System.Text.RegularExpressions
 Imports System.Security.Cryptography
