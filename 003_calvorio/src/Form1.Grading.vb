@@ -268,7 +268,7 @@ Partial Friend Class Form1
                 pctSource.Image = CreateImage(ak)
                 bmp = pctSource.Image
                 index_to_bmp()
-                filesize()
+                shrink_image()
 
                 index_to_bmp()
 

@@ -866,23 +866,21 @@ pass_:
     ''' are scaled to 2000 px keeping the aspect (3000x4000 becomes 2000x2667), and the original
     ''' width is returned.
     ''' </summary>
-    Private Function filesize() As Long
+    Private Function shrink_image() As Long
 
-        If RadioButton8.Checked = False Then Exit Function
+        If RadioButton8.Checked = False Then Return 0
 
 
-        Dim max_bmp_h As Integer = 2000
-        Dim maxheight As Long
+        Dim max_bmp_w As Integer = 2000
 
         Dim width As Long = pctSource.Image.Width
-        If width <= max_bmp_h Then
-            maxheight = width
-            Return maxheight
+        If width <= max_bmp_w Then
+            Return width
         End If
 
         Dim ratio As Double
 
-        ratio = max_bmp_h / width
+        ratio = max_bmp_w / width
 
         Dim dstImg As Bitmap
         Dim destG As Graphics
@@ -890,11 +888,11 @@ pass_:
 
         srcImg = pctSource.Image
 
-        dstImg = New Bitmap(max_bmp_h, ratio * srcImg.Height, srcImg.PixelFormat)
+        dstImg = New Bitmap(max_bmp_w, ratio * srcImg.Height, srcImg.PixelFormat)
         destG = Graphics.FromImage(dstImg)
 
-        Dim fnam_tmp As New RectangleF(0, 0, ratio * srcImg.Width, ratio * srcImg.Height)
-        destG.DrawImage(srcImg, fnam_tmp)
+        Dim dest_rect As New RectangleF(0, 0, ratio * srcImg.Width, ratio * srcImg.Height)
+        destG.DrawImage(srcImg, dest_rect)
         destG.Dispose()
 
         pctSource.Image = dstImg
