@@ -9,7 +9,6 @@ Partial Friend Class Form1
 
 
     Private Function get_corner() As Integer
-        Dim paper_size_cancel_flg As Boolean = False
 
         ux = 0.0 : uy = 0.0 : vx = 0.0 : vy = 0.0
         bmp = New Bitmap(pctSource.Image)
@@ -141,7 +140,6 @@ Partial Friend Class Form1
         Return 0
     End Function
     Private Function get_angle_new(seikai_gazou_or_not As Boolean) As Integer
-        Dim paper_size_cancel_flg As Boolean = False
         Dim i, j As Integer
         Dim mx, my_ As Integer
         Dim x_, y_ As Double
@@ -188,8 +186,7 @@ Partial Friend Class Form1
             ReDim seikai_saikadan_mark_or_not(hyou_yoko_su + 1)
         End If
         Dim dx, dy As Double
-        Dim x1, x2, x3, x4 As Double
-        Dim y1, y2, y3, y4 As Double
+        Dim x1, x2, x3 As Double
         dy = (corner_y(2) - corner_y(1)) / hyou_tate_su
         dx = (corner_x(3) - corner_x(2)) / hyou_yoko_su
 
@@ -299,18 +296,16 @@ err_rtn:
         Resume rtn
     End Function
     Private Function get_pos_x(seikai_or_not As Boolean) As Integer
-        Dim save_level As Integer = 0
         Dim pos_x2(hyou_yoko_su + 1) As Integer
         Dim tmp_pos_x(hyou_yoko_su + 1) As Integer
         Dim x_, y_, pix_y As Double
-        Dim pix_(200) As Integer
         Dim chk_pos As Integer = 0 'chk_pos=0:塗られた,1:塗られていないで連続,9898:正解マークカード
-        Dim j, k As Integer
+        Dim j As Integer
         Dim col As Color
         Dim r, g, b As Integer
         Dim dy As Double
         Dim dx As Double
-        Dim syoki_x, chk_x As Double
+        Dim syoki_x As Double
         Dim x1, x2, x3, x4 As Double
         Dim syoki_y_sa As Integer
         Dim syoki_miss_limit As Double
@@ -322,12 +317,11 @@ err_rtn:
         syoki_miss_limit = dy * 255
         On Error GoTo err_rtn
 
-        get_pos_x = False
+        get_pos_x = 0
         ListBox6.Items.Clear()
         ListBox5.Items.Clear()
         ListBox8.Items.Clear()
         get_pos_cnt = get_pos_cnt + 1
-        k = 0 : chk_x = 0.0
         ' The probe starts 0.3 of a column left of the grid. A dark strip there returns -1.
         syoki_x = corner_x(2) - 0.3 * dx
         y_ = (syoki_x - corner_x(2)) * uuy(2) / dx + corner_y(2) + 1
@@ -344,7 +338,6 @@ err_rtn:
             MsgBox("左下欄外にノイズがあります。")
             Return -1
         End If
-        chk_x = 0.0
         syoki_y_sa = 0
         Do
             Do While syoki_y_sa <= syoki_miss_limit And syoki_x < (corner_x(3) + dx / 3)
@@ -464,7 +457,6 @@ err_rtn:
         If border_x(border_count, 2) = 0 Then
             border_x(border_count, 2) = hyou_yoko_su
         End If
-        Dim ss, sn As Integer
         ReDim pos_x(hyou_yoko_su + 1)
         For i = 0 To hyou_yoko_su + 1
             pos_x(i) = 0

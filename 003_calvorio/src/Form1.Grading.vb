@@ -8,16 +8,14 @@ Partial Friend Class Form1
     Private Sub saiten_2(ByVal flg99 As Boolean)
         Dim gr, i, k, sno As Integer
         Dim setti As Boolean
-        Dim j, Ln, kai, LL, MM, LLL, LLLL, GG, HH As Integer
-        Dim k_max, ta, att As Integer
-        Dim nnn(2) As Boolean
-        Dim ans_deta(500), ten_deta(500), hyou_deta(500), ann, ak, ss, s2, s3, s5 As String
-        Dim atai, ftai_s, chk_ann As String
+        Dim j, Ln, LL, MM, LLL, LLLL, GG, HH As Integer
+        Dim ta, att As Integer
+        Dim ans_deta(500), ten_deta(500), hyou_deta(500), ann, ak, ss, s2, s3 As String
+        Dim atai, chk_ann As String
         Dim ftai As Single
         Dim gg2, gg1 As Single
         Dim ret As MsgBoxResult
         Dim cell_w, cell_h As Integer
-        Dim op2 As Boolean
         Dim yohaku_y As Integer
         Dim mac(3), mac2(3) As Double
         Dim tmp_v As Double
@@ -33,11 +31,9 @@ Partial Friend Class Form1
         Dim px2, py2 As Integer
         Dim ii As Integer
         Dim nkx, fnt_sz As Integer
-        Dim ff As Double
         Dim x_jk2, y_jk2, x_jk3, y_jk3 As Double
         Dim g_cnt As Integer = 0
 
-        Dim pen As New System.Drawing.Pen(Drawing.Color.Blue, 1)
         Dim gr2 As Graphics
         Dim fnt80 As New System.Drawing.Font("ＭＳ ゴシック", 75, FontStyle.Regular)
         Dim fnt40 As New System.Drawing.Font("ＭＳ ゴシック", 50, FontStyle.Regular)
@@ -61,7 +57,6 @@ Partial Friend Class Form1
         Dim rid_msg As String = ""
 
         all_count = Form5.DataGridView1.Rows.Count - 1
-        kai = 0
         aw = "123456789ABCDEFGHIJKLMNOPQRSTU"
 
         File_Name2 = "分析データ.csv"
@@ -106,8 +101,6 @@ Partial Friend Class Form1
             File_Name = "N_" & File_Name
         Loop While 1 <> 0
 
-        kai = 1
-
         Do
             If Microsoft.VisualBasic.Right(RTrim(LTrim(Form3.Label1.Text)), 1) = "\" Then
                 f_path2 = Form3.Label1.Text & File_Name2
@@ -118,11 +111,6 @@ Partial Friend Class Form1
             If rls_fn <> File_Name2 Then Exit Do
             File_Name2 = "N_" & File_Name2
         Loop While 1 <> 0
-
-        kai = 2
-
-        nnn(0) = False
-        nnn(1) = True
 
         Dim ck_fol As String
 
@@ -138,7 +126,6 @@ Partial Friend Class Form1
         End If
 
         LinkLabel15.LinkColor = LinkLabel15.VisitedLinkColor
-        kai = 3
         ProgressBar1.Minimum = 0
         ProgressBar1.Maximum = groupe_count
 
@@ -147,8 +134,6 @@ Partial Friend Class Form1
         ' When no point values are registered, every list row containing a "1" becomes its own
         ' one-row group worth 1 point. More than 300 groups closes the form and ends the program.
         If groupe_count <= 0 Or Not haiten_ok Then set_groupe_default()
-
-        kai = 4
 
         ' The window stays enabled, since a disabled window takes no click and Button10 must stop
         ' the grading: disp_seikai_set(True) locks the menu for each file.
@@ -163,8 +148,6 @@ Partial Friend Class Form1
             k2 = 10 - all_count
             If k2 < 1 Then k2 = 0
         End If
-
-        kai = 5
 
         all_count = all_count + k2
         Me.Cursor = Cursors.WaitCursor
@@ -211,7 +194,6 @@ Partial Friend Class Form1
                     k2 = 10 - all_count - g_cnt
                     If k2 < q Then Exit For
                 End If
-                kai = 501
             End If
             If ck_fol = ".zip" Then
                 g_cnt = multiimage_to_img(ak, False, "zip")
@@ -223,7 +205,6 @@ Partial Friend Class Form1
                     k2 = 10 - all_count - g_cnt
                     If k2 < q Then Exit For
                 End If
-                kai = 501
             End If
             If ck_fol = ".pdf" Then
                 line_etc = "(" & System.IO.Path.GetFileNameWithoutExtension(ak) & "_pdf)"
@@ -235,7 +216,6 @@ Partial Friend Class Form1
                     k2 = 10 - all_count - g_cnt
                     If k2 < q Then Exit For
                 End If
-                kai = 5
             End If
 
 
@@ -278,11 +258,9 @@ Partial Friend Class Form1
                 If gr2 IsNot Nothing Then gr2.Dispose()
                 gr2 = Graphics.FromImage(bmp)
                 get_def_black()
-                kai = 6
 
                 pctSource.Refresh()
                 ProgressBar1.Value = 0
-                op2 = False
 
                 gr = 1
                 tyu = get_angle_new(False)
@@ -367,11 +345,7 @@ Partial Friend Class Form1
                 gr2 = Graphics.FromImage(bmp)
 
                 kekka_su = kekka_su + 1
-                kai = 7
                 For LLL = 1 To groupe_count
-
-                    kai = 9000 + LLL
-
 
                     ProgressBar1.Value = LLL
 
@@ -547,8 +521,6 @@ Partial Friend Class Form1
                     ans_deta2 = ann
 
                     If bekkai_ari(LLL) Then
-
-                        kai = 99000 + LLL
 
                         ann = ""
                         ten_str = ""
@@ -727,8 +699,6 @@ Partial Friend Class Form1
                 On Error GoTo 0
                 For LLL = 1 To groupe_count
 
-                    kai = 20000 + LLL
-
                     sno = 1
                     ' The weight code in groupe(,3) selects the scoring rule. 0 means the group is
                     ' not scored. Below 10000 it is plain points. 10000-19999 is a two-row group
@@ -905,8 +875,6 @@ Partial Friend Class Form1
                         gr2.DrawString("別", fnt6, Brushes.Magenta, nkx, y_zahyou + 3)
                     End If
 
-                    ff = PictureBox1.Width / bmp.Width
-
                     If flg99 Then
 
                         LL = groupe(LLL, 2) + 1
@@ -927,7 +895,6 @@ Partial Friend Class Form1
                         MM = border_x(MM, 2)
                         ftai = MM
                         get_zahyou(ftai, LLLL)
-                        k_max = Int(ff * (1 / 2 + cell_h / 4.5))
                         max_2x = atai3 + (x_zahyou - atai3) * 0.9
                         yohaku_y = Int(cell_h / 12)
 
@@ -1216,7 +1183,6 @@ quit_de_yo:
         disp_seikai_set(False)
 
         Me.Enabled = True
-        pen.Dispose()
         fnt40.Dispose()
         fnt48.Dispose()
         gr2 = Graphics.FromImage(bmp)

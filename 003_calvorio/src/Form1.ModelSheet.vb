@@ -266,10 +266,6 @@ pass:
             Exit Sub
         End If
 
-        Dim str As String
-
-        str = ""
-
         Dim yy As Integer
         ' Rows per block times blocks, using the same "- 3" as chk_gyou.
         yy = (hyou_tate_su - 3) * (border_count)
@@ -278,7 +274,7 @@ pass:
         ListBox2.Items.Clear()
         ProgressBar1.Maximum = yy
 
-        Dim a As String, b As String, wrk As String
+        Dim b As String, wrk As String
         Dim i As Integer
 
         wrk = ""
@@ -304,7 +300,6 @@ pass:
 
         seikai_blank_filenam = b
 
-        str = ""
         For i = 1 To yy
             b = chk_gyou(i, True)
             ListBox1.Items.Add(b)
@@ -441,7 +436,6 @@ ERR_:
     Private Sub open_seikai()
 
         Dim a As Integer
-        Dim seikai_info(2) As String
         dlgOpen.Multiselect = False
         dlgOpen.Filter = org_f_0
         dlgOpen.FileName = org_f_1
@@ -604,10 +598,6 @@ ERR_:
         Next
     End Sub
     Private Sub Form1_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
-        Dim NewWinH, NewWinW As Integer
-        NewWinH = Screen.PrimaryScreen.Bounds.Height
-        NewWinW = Screen.PrimaryScreen.Bounds.Width
-
         Panel1.Top = ProgressBar1.Top + 1.2 * (ProgressBar1.Height)
         Panel1.Left = 5
         Panel1.Width = Me.Width - TabControl1.Width * 1.1 - 5
@@ -650,7 +640,6 @@ ERR_:
         On Error Resume Next
 
         Dim a As Integer
-        Dim comArray() As String = New String(3) {}
 
         ' This runs before the confirmation, so it also runs when the user cancels.
         Call markuninfo_file_set()
@@ -780,7 +769,6 @@ pass_:
         Dim newbmp As New Bitmap(pctSource.Width, pctSource.Height)
         '描画先とするImageオブジェクトを作成する
         Dim g As Graphics = Graphics.FromImage(newbmp)
-        Dim bm As Bitmap = soubm
 
         ''imageオブジェクトに対して座標を指定し、傾ける角度をを指定
         Dim x, y As Double
@@ -806,12 +794,11 @@ pass_:
                               New Point(CType(x3, Integer), CType(y3, Integer)) _
                               }
 
-        g.DrawImage(bm, points) 'カンバスに描画
+        g.DrawImage(soubm, points) 'カンバスに描画
         pctSource.Image = newbmp
         pctSource.Width = wid
         pctSource.Height = Hei
         g.Dispose()
-        bm.Dispose()
 
         soubm.Dispose()
 

@@ -349,7 +349,7 @@ no_corner:
     ''' side and bottom on the right; a column exactly at half counts as right.
     ''' </summary>
     Private Sub get_zahyou(ByVal cell_x As Integer, ByVal cell_y As Integer)
-        Dim x_pos, y_pos, cx, area_no, area, rate, rate2 As Double
+        Dim x_pos, y_pos, area As Double
         ' CDbl throws on non-numeric text.
         Dim size_rate As Double = Val(CDbl(TextBox7.Text) / 3) + 1
         If size_rate < 1 Then
@@ -360,14 +360,11 @@ no_corner:
             size_rate = 33
             TextBox7.Text = "100"
         End If
-        rate = 0.75
-        rate2 = 1 - rate
         ' Without a measured angle the result is (0,0).
         If get_angle_flg = False Then
             x_zahyou = 0
             y_zahyou = 0
         Else
-            cx = cell_x
             area = 1
             If cell_x < hyou_yoko_su / 2 Then
                 If cell_y > hyou_tate_su / 2 Then area = 2
@@ -378,7 +375,6 @@ no_corner:
                     area = 3
                 End If
             End If
-            area_no = area
             Select Case area
                 Case 1
                     x_pos = pos_x(cell_x) - (hyou_tate_su - cell_y) * vvx(1)
@@ -405,12 +401,11 @@ no_corner:
     ''' </summary>
     Private Function chk_cell_point(ByVal x As Integer, ByVal y As Integer) As Boolean
         On Error GoTo L1
-        Dim pix, pix_sum As Integer
+        Dim pix As Integer
         Dim pix_color As System.Drawing.Color = bmp.GetPixel(x, y)
         pix = CInt((Int(pix_color.R) + Int(pix_color.G) + Int(pix_color.B)) / 3)
         If kinji_flg Then
             pctSource.Visible = True
-            pix_sum = Int(pix_color.R) + Int(pix_color.G) + Int(pix_color.B)
         End If
         If pix < def_black Then
             Return True
@@ -436,17 +431,14 @@ L1:
             Exit Sub
         End If
         Dim rate, rate2 As Double
-        Dim cx, area, area_no, rect_x, rect_y, rect_w, rect_h, mag As Integer
+        Dim area, rect_x, rect_y, rect_w, rect_h As Integer
         Dim g As Graphics
         Dim mark_pen As New Pen(Color.Green)
         On Error GoTo L0
         g = Graphics.FromImage(bmp)
-        mag = CInt(bmp.Width / PictureBox1.Width)
-        mag = 1
         rate = 0.9
         rate2 = 1 - rate
         If get_angle_flg = False Then End
-        cx = cell_x
         area = 1
         If cell_x < hyou_yoko_su / 2 Then
             If cell_y > hyou_tate_su / 2 Then
@@ -459,7 +451,6 @@ L1:
                 area = 3
             End If
         End If
-        area_no = area
         Select Case area
             Case 1
                 x_pos = pos_x(cell_x) - (hyou_tate_su - cell_y) * vvx(1)
@@ -500,8 +491,7 @@ L0:
     ''' </summary>
     Private Sub kaiki_line(ByVal place As Integer)
         Dim sum_x, sum_y, sum_xx, sum_yy, sum_xy, tmp, slope, intercept As Double
-        Dim low_cnt, ii, jj, end_flg As Integer
-        Dim g As Graphics = pctSource.CreateGraphics()
+        Dim ii, jj As Integer
         sum_x = 0
         sum_y = 0
         sum_xx = 0
@@ -543,8 +533,6 @@ L0:
                 slope = (sum_xy - sum_x * sum_y) / (sum_xx - sum_x * sum_x)
                 aa(1) = slope
                 bb(1) = intercept
-                ux = 1
-                uy = slope
                 ' u is the unit vector (1, slope)/sqrt(slope^2+1).
                 ux = 1 / Math.Sqrt(slope * slope + 1)
                 uy = slope / Math.Sqrt(slope * slope + 1)
@@ -577,16 +565,10 @@ L0:
                 slope = (sum_xy - sum_x * sum_y) / (sum_xx - sum_x * sum_x)
                 aa(2) = slope
                 bb(2) = intercept
-                vx = slope
-                vy = 1
                 ' v is the unit vector (slope, 1)/sqrt(slope^2+1).
                 vx = slope / Math.Sqrt(slope * slope + 1)
                 vy = 1 / Math.Sqrt(slope * slope + 1)
             Case 3
-                For jj = 0 To 100
-                    If kaiki_y(jj) < 400 Then low_cnt = low_cnt + 1
-                Next
-                If end_flg = 2 Then End
                 For ii = 0 To 99
                     For jj = ii + 1 To 100
                         If kaiki_y(jj) > kaiki_y(ii) Then
@@ -645,7 +627,6 @@ L0:
                 aa(4) = slope
                 bb(4) = intercept
         End Select
-        g.Dispose()
     End Sub
 
     ''' <summary>
@@ -667,10 +648,7 @@ L0:
     ''' cells are outlined in orange directly on bmp.
     ''' </summary>
     Private Function cell_chk(ByVal cell_x As Integer, ByVal cell_y As Integer, ByVal mark_flg As Boolean) As Integer
-        Dim x1, y1, x2, y2, th, cx, area_sz, black_cnt, area_no, area, px, py, rate, rate2, step_x, step_y, size_rate As Double
-        Dim work(4) As Double
-        Dim cell_x0 As Integer = cell_x
-        Dim cell_y0 As Integer = cell_y
+        Dim x1, y1, x2, y2, th, area_sz, black_cnt, area, px, py, rate, rate2, step_x, step_y, size_rate As Double
         If cell_x = hyou_yoko_su And cell_y = hyou_tate_su Then
             Return -1
         End If
@@ -690,7 +668,6 @@ L0:
         cell_chk = 0
         If get_angle_flg = False Then
         Else
-            cx = cell_x
             area = 1
             If cell_x < hyou_yoko_su / 2 Then
                 If cell_y > hyou_tate_su / 2 Then
@@ -703,7 +680,6 @@ L0:
                     area = 3
                 End If
             End If
-            area_no = area
             ' Each quadrant is placed from its own nearest corner and that corner's step values,
             ' so skew is taken locally. Quadrant 1 here uses corner 1's y with the step values of
             ' index 2.

@@ -108,7 +108,7 @@ Partial Class Form1
 
         If Not Directory.Exists(out_folder) Then
 
-            Dim di As DirectoryInfo = Directory.CreateDirectory(out_folder)
+            Directory.CreateDirectory(out_folder)
 
         End If
 
