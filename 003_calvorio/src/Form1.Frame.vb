@@ -537,15 +537,15 @@ set_size:
         hyou_yoko_su = Val(TextBox9.Text)
         hyou_tate_su = Val(TextBox8.Text)
     End Sub
-    Private Function multiimage_to_img(pdf_file_path As String, seikai_or_not As Boolean, ByVal file_syu As String) As Integer
+    Private Function multiimage_to_img(file_path As String, seikai_or_not As Boolean, ByVal file_syu As String) As Integer
         Dim proc As New System.Diagnostics.Process()
         Dim lret, i As Integer
         lret = 0
         Dim cur As Integer = 0
-        Dim zz As String = "false"
+        Dim review_arg As String = "false"
         Dim fn As String
         If seikai_or_not Then
-            zz = "true"
+            review_arg = "true"
         End If
         Dim exe_ As String = ""
 
@@ -596,12 +596,12 @@ set_size:
         End If
 
         lret = 0
-        fn = pdf_file_path.Trim()
+        fn = file_path.Trim()
         With proc
             .StartInfo.FileName = exe_
             ' The format is a leading comma, then file, "true" for a reference card, and folder.
             ' Mono splits the arguments as a shell does, where a backslash only escapes.
-            .StartInfo.Arguments = ("," & fn & "," & zz & "," & out_folder & "\tmp" & Str(i).Trim()).Replace("\"c, Path.DirectorySeparatorChar)
+            .StartInfo.Arguments = ("," & fn & "," & review_arg & "," & out_folder & "\tmp" & Str(i).Trim()).Replace("\"c, Path.DirectorySeparatorChar)
             SetWindowPos(Me.Handle.ToInt32, -2, 0, 0, 0, 0, 67)
             .Start()
             .WaitForExit()

@@ -23,7 +23,7 @@ Partial Friend Class Form1
         Dim line_setti As String
         Dim atai3, atai4 As Single
         Dim max_2x, max_y As Integer
-        Dim syori_mei As String
+        Dim result_dir As String
         Dim bun_maisu As Boolean
         Dim k2 As Integer
         Dim ten_str As String
@@ -50,14 +50,14 @@ Partial Friend Class Form1
         Dim q As Integer
 
         Dim tyu As Integer
-        Dim c_day As String
-        Dim aw As String
+        Dim end_msg As String
+        Dim mark_labels As String
         Dim org_msg As String = "（注)『▶』マークのついた箇所は、当該の問題およびその前の指定された問題が正解の場合のみ○と判定されます。"
         org_msg = org_msg & vbCrLf & "　　『別』と記されている箇所は、その解答欄に別解があることを示しています。"
         Dim rid_msg As String = ""
 
         all_count = Form5.DataGridView1.Rows.Count - 1
-        aw = "123456789ABCDEFGHIJKLMNOPQRSTU"
+        mark_labels = "123456789ABCDEFGHIJKLMNOPQRSTU"
 
         File_Name2 = "分析データ.csv"
 
@@ -383,7 +383,7 @@ Partial Friend Class Form1
                             ' falls back to the 30-character default.
                             If Len(atai) < 20 Then
                                 If Len(atai) = 0 Then
-                                    atai = "123456789ABCDEFGHIJKLMNOPQRSTU"
+                                    atai = mark_labels
                                 Else
                                     atai = atai & "                   "
                                     atai = atai.Substring(0, 20)
@@ -546,7 +546,7 @@ Partial Friend Class Form1
 
                             If Len(atai) < 20 Then
                                 If Len(atai) = 0 Then
-                                    atai = "123456789ABCDEFGHIJKLMNOPQRSTU"
+                                    atai = mark_labels
                                 Else
                                     atai = atai & "                   "
                                     atai = atai.Substring(0, 20)
@@ -924,9 +924,9 @@ Partial Friend Class Form1
                 FileClose(1)
 
                 ' The results folder is made first when it is gone, so the CSV can be opened in it.
-                syori_mei = Form3.Label1.Text
-                If Dir(syori_mei, FileAttribute.Directory) = "" Then
-                    MkDir(syori_mei)
+                result_dir = Form3.Label1.Text
+                If Dir(result_dir, FileAttribute.Directory) = "" Then
+                    MkDir(result_dir)
                 End If
 
                 FileOpen(1, f_path, OpenMode.Append)
@@ -1040,10 +1040,10 @@ Partial Friend Class Form1
                     hyou_deta(0) = ""
 
                     For LL = 1 To groupe_count
-                        ' The header shows the first N characters of aw, where N is the length of
-                        ' the group's first registered row. For example, a length of 4 gives
-                        ' "1234".
-                        hyou_deta(LL + 1) = aw.Substring(0, Len(ListBox1.Items.Item(groupe(LL, 1) - 1)))
+                        ' The header shows the first N characters of mark_labels, where N is the
+                        ' length of the group's first registered row. For example, a length of 4
+                        ' gives "1234".
+                        hyou_deta(LL + 1) = mark_labels.Substring(0, Len(ListBox1.Items.Item(groupe(LL, 1) - 1)))
                     Next LL
 
 
@@ -1170,15 +1170,15 @@ quit_de_yo:
         SetWindowPos(Me.Handle.ToInt32, -2, 0, 0, 0, 0, 67)
         Me.Cursor = Cursors.Default
         Label28.Visible = False
-        c_day = "指定した答案の採点が終了しました。"
-        c_day = c_day & vbCrLf & vbCrLf & "採点/分析結果は、" & f_path & " および " & f_path2 & " に保存されました."
+        end_msg = "指定した答案の採点が終了しました。"
+        end_msg = end_msg & vbCrLf & vbCrLf & "採点/分析結果は、" & f_path & " および " & f_path2 & " に保存されました."
         If ListBox3.Items.Count > 0 Then
-            c_day = c_day & vbCrLf & vbCrLf & " ※※読み取れない用紙がありました。ファイル名を err_log.csv に記録しました。"
+            end_msg = end_msg & vbCrLf & vbCrLf & " ※※読み取れない用紙がありました。ファイル名を err_log.csv に記録しました。"
 
         End If
 
         Label28.Visible = False
-        MsgBox(c_day, MsgBoxStyle.OkOnly, "採点終了")
+        MsgBox(end_msg, MsgBoxStyle.OkOnly, "採点終了")
         Me.Text = tit
         disp_seikai_set(False)
 
