@@ -314,7 +314,7 @@ err_rtn:
         dx = (corner_x(3) - corner_x(2)) / hyou_yoko_su
         ' A pixel's darkness is 765 minus r+g+b. A strip of about dy pixels counts as marked above
         ' dy*255, that is when its mean r+g+b is below 510. Example: dy = 20 gives 5100.
-        syoki_miss_limit = dy * 255
+        syoki_miss_limit = dy * max_col_val
         On Error GoTo err_rtn
 
         get_pos_x = 0
@@ -332,7 +332,7 @@ err_rtn:
             pix_y = y_ + x_ * vvy(2) / dy
             col = bmp.GetPixel(syoki_x, pix_y)
             r = col.R : g = col.G : b = col.B
-            syoki_y_sa = syoki_y_sa + (255 * 3 - (r + g + b))
+            syoki_y_sa = syoki_y_sa + (max_col_val * 3 - (r + g + b))
         Next
         If syoki_y_sa > syoki_miss_limit Then
             MsgBox("左下欄外にノイズがあります。")
@@ -348,7 +348,7 @@ err_rtn:
                     pix_y = y_ + x_ * vvy(2) / dy
                     col = bmp.GetPixel(syoki_x, pix_y)
                     r = col.R : g = col.G : b = col.B
-                    syoki_y_sa = syoki_y_sa + (255 * 3 - (r + g + b))
+                    syoki_y_sa = syoki_y_sa + (max_col_val * 3 - (r + g + b))
                 Next
             Loop
             If syoki_x >= corner_x(3) Then
@@ -363,7 +363,7 @@ err_rtn:
                     pix_y = y_ + x_ * vvy(2) / dy
                     col = bmp.GetPixel(syoki_x, pix_y)
                     r = col.R : g = col.G : b = col.B
-                    syoki_y_sa = syoki_y_sa + (255 * 3 - (r + g + b))
+                    syoki_y_sa = syoki_y_sa + (max_col_val * 3 - (r + g + b))
                 Next
             Loop
             If syoki_x >= corner_x(3) And syoki_y_sa > syoki_miss_limit Then

@@ -44,7 +44,7 @@ Partial Friend Class Form1
         Dim ans_chk5 As String
         Dim File_Name, f_path, rls_fn, nwfn, File_Name2, f_path2, nwfile_name, nwfile_name2 As String
         Dim k_ten As Integer
-        Dim ChkMarkList(500) As Boolean
+        Dim ChkMarkList(Max_groupe_count) As Boolean
         Dim ncx, ncy As Double
         Dim g_cnt2 As Integer = 0
         Dim q As Integer

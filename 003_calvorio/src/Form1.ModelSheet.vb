@@ -138,7 +138,7 @@ Partial Friend Class Form1
             Dim top As Integer = bmp.Height * 0.25
 
 
-            Dim mx_hei As Double = 255
+            Dim mx_hei As Double = max_col_val
 
             ' Scans ten columns from 0.298 to 0.73 of the width, from the offset row down to a
             ' quarter of the height. mx_hei ends as the darkest gray found there.
@@ -167,7 +167,7 @@ Partial Friend Class Form1
             Dim b_per As Integer
             ' Turns the threshold into a darkness percent: def_black 135 gives Int(0.5 + 47.06) =
             ' 47. The manual branch inverts this, so 47 gives 135.15.
-            b_per = Int(0.5 + (100 * (255 - (def_black)) / 255))
+            b_per = Int(0.5 + (100 * (max_col_val - (def_black)) / max_col_val))
             If b_per > 100 Then b_per = 100
             TextBox6.Text = b_per
 
@@ -190,7 +190,7 @@ Partial Friend Class Form1
 
             ' In manual mode TextBox6 alone sets the threshold, and def_white keeps its last
             ' value.
-            Dim bp As Double = 255 * (100 - Val(TextBox6.Text)) / 100
+            Dim bp As Double = max_col_val * (100 - Val(TextBox6.Text)) / 100
             def_black = bp
 
         End If

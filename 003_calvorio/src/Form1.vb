@@ -58,8 +58,8 @@ Partial Class Form1
     ''' </summary>
     Public border_x(75, 2) As Integer 'In_out,Bnum,col_start
     Dim b_or_w(500, 25) As Short
-    Public bekkai_ari(500) As Boolean
-    Public groupe(500, 3) As Short '1列目：所属するグループ番号、2列目：科目の種類で決まる0～5の数値、3列目：科目の種類で決まる0～5の数値
+    Public bekkai_ari(Max_groupe_count) As Boolean
+    Public groupe(Max_groupe_count, 3) As Short '1列目：所属するグループ番号、2列目：科目の種類で決まる0～5の数値、3列目：科目の種類で決まる0～5の数値
     Dim seikai_blank_filenam As String = ""
     Dim org_f_9 As String =
        "JPEG(*.jpg)|*.jpg|ビットマップ(*.bmp)|*.bmp|PNG(*.png)|*.png|tif(*.tif*)|*.tif*|pdf(*.pdf)|*.pdf|zip(*.zip)|*.zip"
