@@ -2,22 +2,6 @@ Imports System.IO
 Imports System.IO.Compression
 
 Public Class Form1
-    Private Declare Function SetWindowPos Lib "user32" (ByVal hWnd As Integer, _
-    ByVal hWndInsertAfter As Integer, ByVal X As Integer, _
-    ByVal Y As Integer, ByVal cx As Integer, _
-    ByVal cy As Integer, ByVal wFlags As Integer) As Integer
-    Private Const HWND_NOTOPMOST As Int16 = -2 ' ウィンドウを最前面から解除
-    Private Const HWND_TOPMOST As Int16 = -1   ' ウィンドウを最前面に指定
-    Private Const SWP_NOSIZE As Int16 = 1      ' サイズ変更(cx、cy 引数を無視する)
-    Private Const SWP_NOMOVE As Int16 = 2      ' 位置変更(X、Y引数を無視する)
-    Private Const SWP_SHOWWINDOW As Int16 = 64 ' ウィンドウを表示する
-    Public cmbo_path As Boolean
-    Public cmbo_path2 As Boolean
-    Private filepath As String = ""
-    Private cmd2 As String
-    Private cmds() As String
-    Private out_file As String
-    Private out_folder As String = ""
     Private pdf As String
     Private seikai_or_not As Boolean = False '2値処理をするかどうか
     Private cancel_flg As Boolean = False
@@ -93,7 +77,6 @@ Public Class Form1
         Dim myEntry As ZipArchiveEntry
         Dim im_cnt As Integer = 0
         Dim out_file As String = tmp_out_folder & "\dest_files.txt"
-        Dim i_tgt As String = tmp_out_folder & "\"
 
         FileOpen(1, out_file, OpenMode.Output)
         ListBox1.Items.Clear()
@@ -129,14 +112,13 @@ Public Class Form1
                         Continue For
                     End If
                     ListBox1.Items.Add(tgt_file)
-                    Print(1, i_tgt & tgt_file & vbCrLf)
+                    Print(1, i_dest & tgt_file & vbCrLf)
                     Dim zipName As String = entry.FullName
                     myEntry = archive.GetEntry(zipName)
 
                     If myEntry Is Nothing Then
                         Continue For
                     Else
-                        Path.GetFileName(zipName)
                         myEntry.ExtractToFile(destPath, True)
                     End If
                     im_cnt += 1

@@ -1,26 +1,7 @@
 Public Class Form1
-    Public cmbo_path, cmbo_path2 As Boolean
-    Dim filepath As String = "
-    Dim cmd2$
-    Dim cmds As String()
-    Dim out_file$
-    Dim out_folder$ = "
-
     Dim pdf As String
 
     Dim seikai_or_not As Boolean = False
-    Private Declare Function SetWindowPos Lib "user32" _
-   (ByVal hWnd As Integer, ByVal hWndInsertAfter As Integer, _
-   ByVal X As Integer, ByVal Y As Integer, _
-   ByVal cx As Integer, ByVal cy As Integer, _
-   ByVal wFlags As Integer) As Integer
-
-
-    Private Const HWND_NOTOPMOST As Short = -2
-    Private Const HWND_TOPMOST As Short = -1
-    Private Const SWP_NOSIZE As Short = &H1S
-    Private Const SWP_NOMOVE As Short = &H2S
-    Private Const SWP_SHOWWINDOW As Short = &H40S
     Private tmp_out_folder As String
 
     Public Function DeleteFolder(ByVal astrDesFolderName As String) As Boolean
@@ -71,14 +52,11 @@ Public Class Form1
     Private Sub get_png()
         Me.ListBox1.Items.Clear()
         Me.Button1.Enabled = False
-        Dim out_temp_file As String = tmp_out_folder + "\" + "1.png"
-        filepath = pdf
 #If PDF Then
         ' work001, built from these files: poppler's pdftoppm renders the pages.
         add_list(pdf_to_png())
 #Else
-        Dim grob As Graphics = Graphics.FromImage(New Bitmap(2100, 1500))
-        Dim img As Image = Image.FromFile(filepath)
+        Dim img As Image = Image.FromFile(pdf)
         ' 総ページ数の取得
         Dim dim1 As New System.Drawing.Imaging.FrameDimension(img.FrameDimensionsList(0))
         Dim maxPage As Integer = img.GetFrameCount(dim1)
@@ -97,14 +75,8 @@ Public Class Form1
         Next
         '画像の破棄
         img.Dispose()
-        '描画先の破棄
-        grob.Dispose()
         add_list(maxPage)
 #End If
-
-    End Sub
-    Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-
 
     End Sub
     Public Shared Function CreateImage(ByVal filename As String) As _
@@ -194,11 +166,6 @@ Public Class Form1
             Environment.ExitCode = 0
             Me.Close()
         End If
-
-    End Sub
-
-    Private Sub Form1_MouseDown(sender As Object, e As MouseEventArgs) Handles Me.MouseDown
-
 
     End Sub
 End Class

@@ -57,7 +57,6 @@ Partial Class Form1
     ''' comment.
     ''' </summary>
     Public border_x(75, 2) As Integer 'In_out,Bnum,col_start
-    Dim b_or_w(500, 25) As Short
     Public bekkai_ari(Max_groupe_count) As Boolean
     Public groupe(Max_groupe_count, 3) As Short '1列目：所属するグループ番号、2列目：科目の種類で決まる0～5の数値、3列目：科目の種類で決まる0～5の数値
     Dim seikai_blank_filenam As String = ""
@@ -68,14 +67,12 @@ Partial Class Form1
     ''' </summary>
     Dim org_f_10 As String = "*.bmp;*.jpg;*.jpeg;*.png;*.tif*;*.pdf;*.zip"
     Dim tyudan_flg As Boolean = False
-    Dim appdatafolder As String = "ApplicationData"
     Public jouken_kosu As Integer = 0
     Public jouken_tuki_mondai_groupe(20) As Integer
     Public jouken_mondai_groupe(20, 2) As Integer '1列目:月-1、2列目：その月の上限問題数、3列目：実施した問題数
     Dim pass__ As String = ""
     Dim dialog4_show_count As Integer = 0
     Dim II0OIoO0Oo1l1I0OIo As String = "0"
-    Dim bmp_set_flg As Boolean = False
     Dim kaiki_x(100) As Integer
     Dim kaiki_y(100) As Integer
     Dim sekisann_maisu As Integer = 0
