@@ -2,7 +2,7 @@ Imports System.IO
 Imports System.IO.Compression
 
 Public Class Form1
-    Private pdf As String
+    Private source_file As String
     Private seikai_or_not As Boolean = False '2値処理をするかどうか
     Private cancel_flg As Boolean = False
     Private tmp_out_folder As String = System.IO.Directory.GetCurrentDirectory & "\workspace"
@@ -57,7 +57,7 @@ Public Class Form1
             Me.Close()
             End
         End If
-        pdf = cmds(1).Trim
+        source_file = cmds(1).Trim
         tmp_out_folder = cmds(3)
         ' Only "false" turns review mode off. Any other value turns it on.
         If cmds(2).Trim.ToLower = "false" Then
@@ -89,7 +89,7 @@ Public Class Form1
 
         ' An archive that can't be opened or read ends the extraction like an empty one.
         On Error GoTo zip_end
-        Using archive As ZipArchive = ZipFile.OpenRead(pdf)
+        Using archive As ZipArchive = ZipFile.OpenRead(source_file)
             For Each entry As ZipArchiveEntry In archive.Entries
                 If cancel_flg Then
                     Exit For

@@ -1,5 +1,5 @@
 Public Class Form1
-    Dim pdf As String
+    Dim source_file As String
 
     Dim seikai_or_not As Boolean = False
     Private tmp_out_folder As String
@@ -34,7 +34,7 @@ Public Class Form1
             Me.Close()
             Exit Sub
         End If
-        pdf = args(1).Trim()
+        source_file = args(1).Trim()
         tmp_out_folder = args(3)
         ' Any value other than "false" (after trimming, in any case) turns on page selection.
         If args(2).Trim().ToLower() = "false" Then
@@ -56,7 +56,7 @@ Public Class Form1
         ' work001, built from these files: poppler's pdftoppm renders the pages.
         add_list(pdf_to_png())
 #Else
-        Dim img As Image = Image.FromFile(pdf)
+        Dim img As Image = Image.FromFile(source_file)
         ' 総ページ数の取得
         Dim dim1 As New System.Drawing.Imaging.FrameDimension(img.FrameDimensionsList(0))
         Dim maxPage As Integer = img.GetFrameCount(dim1)

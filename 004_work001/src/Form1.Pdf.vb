@@ -7,7 +7,7 @@ Partial Class Form1
     Private Function pdf_to_png() As Integer
         Me.Text = "pdf から画像を抽出"
         Dim folder As String = tmp_out_folder.Replace("\"c, IO.Path.DirectorySeparatorChar)
-        Dim render As New ProcessStartInfo("pdftoppm", "-png -r 150 """ & pdf & """ """ & IO.Path.Combine(folder, "page") & """")
+        Dim render As New ProcessStartInfo("pdftoppm", "-png -r 150 """ & source_file & """ """ & IO.Path.Combine(folder, "page") & """")
         render.UseShellExecute = False
         Using p As Process = Process.Start(render)
             p.WaitForExit()
