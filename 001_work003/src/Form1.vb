@@ -11,7 +11,7 @@ Public Class Form1
     ''' Deletes only the files directly in the folder, not subfolders or the folder itself. Any
     ''' error returns False, possibly after some files are already gone.
     ''' </summary>
-    Public Function DeleteFolder(ByVal astrDesFolderName As String) As Boolean
+    Public Function DeleteFiles(ByVal astrDesFolderName As String) As Boolean
 
         Dim blnResult As Boolean = False
 
@@ -67,7 +67,7 @@ Public Class Form1
         End If
 
         ' Clears leftovers so the work folder holds only this run's images and list.
-        DeleteFolder(tmp_out_folder)
+        DeleteFiles(tmp_out_folder)
         Call get_png()
     End Sub
 

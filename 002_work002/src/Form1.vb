@@ -4,7 +4,7 @@ Public Class Form1
     Dim seikai_or_not As Boolean = False
     Private tmp_out_folder As String
 
-    Public Function DeleteFolder(ByVal astrDesFolderName As String) As Boolean
+    Public Function DeleteFiles(ByVal astrDesFolderName As String) As Boolean
         Dim blnRtn As Boolean = False
         Try
             For Each strFile As String In System.IO.Directory.GetFiles(astrDesFolderName)
@@ -44,7 +44,7 @@ Public Class Form1
         End If
         ' Only files directly in the folder are deleted, and any failure is ignored, so old page
         ' files can remain.
-        DeleteFolder(tmp_out_folder)
+        DeleteFiles(tmp_out_folder)
 
         get_png()
 

@@ -552,12 +552,12 @@ set_size:
         i = 0
         Do
             ' This picks the first tmpN folder that was absent, and is then created, or for which
-            ' DeleteFolder returns True.
+            ' DeleteFiles returns True.
             If Directory.Exists(out_folder & "\tmp" & Str(i).Trim()) = False Then
                 Directory.CreateDirectory(out_folder & "\tmp" & Str(i).Trim())
                 Exit Do
             Else
-                If DeleteFolder(out_folder & "\tmp" & Str(i).Trim()) Then
+                If DeleteFiles(out_folder & "\tmp" & Str(i).Trim()) Then
                     Exit Do
                 End If
             End If

@@ -42,7 +42,7 @@ Partial Friend Class Form1
     ''' Deletes only the files directly in the folder, not subfolders or the folder itself. Any
     ''' error returns False, possibly after some files are already gone.
     ''' </summary>
-    Public Function DeleteFolder(ByVal astrDesFolderName As String) As Boolean
+    Public Function DeleteFiles(ByVal astrDesFolderName As String) As Boolean
         Dim blnRtn As Boolean = False
         Try
             For Each strFile As String In System.IO.Directory.GetFiles(astrDesFolderName)

@@ -113,10 +113,10 @@ Partial Class Form1
         End If
 
         ' Leftovers from an earlier run are cleared so the workspace starts empty. The result of
-        ' DeleteFolder does not stop startup.
+        ' DeleteFiles does not stop startup.
         If Directory.EnumerateFileSystemEntries(out_folder).Any Then
 
-            If DeleteFolder(out_folder) = False Then
+            If DeleteFiles(out_folder) = False Then
 
             End If
 
