@@ -5,7 +5,7 @@ Imports System.Drawing.Imaging
 
 Partial Friend Class Form1
     Inherits System.Windows.Forms.Form
-    Private Sub saiten_2(ByVal flg99 As Boolean)
+    Private Sub saiten_2(ByVal annotate As Boolean)
         Dim gr, i, k, sno As Integer
         Dim setti As Boolean
         Dim j, Ln, LL, MM, LLL, LLLL, GG, HH As Integer
@@ -62,9 +62,9 @@ Partial Friend Class Form1
         File_Name2 = "分析データ.csv"
 
         setti = RadioButton5.Checked
-        ' Unless flg99 is set, the first display option is forced on. The user's choice saved in
+        ' Unless annotate is set, the first display option is forced on. The user's choice saved in
         ' setti is restored on cancel and at the end.
-        If Not flg99 Then
+        If Not annotate Then
             RadioButton5.Checked = True
             RadioButton6.Checked = False
         End If
@@ -112,10 +112,10 @@ Partial Friend Class Form1
             File_Name2 = "N_" & File_Name2
         Loop While 1 <> 0
 
-        Dim ck_fol As String
+        Dim ext As String
 
-        dlgOpen.Filter = org_f_9
-        dlgOpen.FileName = org_f_10
+        dlgOpen.Filter = sheet_filter
+        dlgOpen.FileName = sheet_file_names
         dlgOpen.Multiselect = True
         dlgOpen.Title = "登録済みの配点データに従って採点するマークシート画像ファイル(BMP,JPG,GIF,PNG,PDF,ZIP,TIF)を指定してください" & vbCrLf
         If dlgOpen.ShowDialog() = System.Windows.Forms.DialogResult.Cancel Then
@@ -153,7 +153,7 @@ Partial Friend Class Form1
         Me.Cursor = Cursors.WaitCursor
 
         g_cnt = 0
-        ck_fol = ""
+        ext = ""
         SetWindowPos(Me.Handle.ToInt32, -1, 0, 0, 0, 0, 1)
         SetWindowPos(Me.Handle.ToInt32, -2, 0, 0, 0, 0, 67)
 
@@ -183,8 +183,8 @@ Partial Friend Class Form1
             ' Container files are split into pages by multiimage_to_img. The returned count is how
             ' many entries of multi_file_names are graded. line_etc tags the CSV file-name column
             ' and the saved image name with the container name.
-            ck_fol = System.IO.Path.GetExtension(ak).ToLower
-            If ck_fol = ".tif" Or ck_fol = ".tiff" Then
+            ext = System.IO.Path.GetExtension(ak).ToLower
+            If ext = ".tif" Or ext = ".tiff" Then
                 line_etc = "(" & System.IO.Path.GetFileNameWithoutExtension(ak) & "_tif)"
                 g_cnt = multiimage_to_img(ak, False, "tiff")
                 If g_cnt < 1 Then GoTo next_ak
@@ -195,7 +195,7 @@ Partial Friend Class Form1
                     If k2 < q Then Exit For
                 End If
             End If
-            If ck_fol = ".zip" Then
+            If ext = ".zip" Then
                 g_cnt = multiimage_to_img(ak, False, "zip")
                 line_etc = "(" & System.IO.Path.GetFileNameWithoutExtension(ak) & ")"
                 If g_cnt < 1 Then GoTo next_ak
@@ -206,7 +206,7 @@ Partial Friend Class Form1
                     If k2 < q Then Exit For
                 End If
             End If
-            If ck_fol = ".pdf" Then
+            If ext = ".pdf" Then
                 line_etc = "(" & System.IO.Path.GetFileNameWithoutExtension(ak) & "_pdf)"
                 g_cnt = multiimage_to_img(ak, False, "pdf")
                 If g_cnt < 1 Then GoTo next_ak
@@ -875,7 +875,7 @@ Partial Friend Class Form1
                         gr2.DrawString("別", fnt6, Brushes.Magenta, nkx, y_zahyou + 3)
                     End If
 
-                    If flg99 Then
+                    If annotate Then
 
                         LL = groupe(LLL, 2) + 1
                         MM = Int((LL - 2) / (hyou_tate_su - 3))
@@ -957,7 +957,7 @@ Partial Friend Class Form1
 
                 FileClose(2)
 
-                If flg99 Then
+                If annotate Then
                     ' When get_angle_new returned 9898, a noise warning is drawn below the sheet.
                     If tyu = 9898 Then
                         gr2.DrawString("下端のノイズのために、正確に読み取れなかった可能性があります。", fnt6, Brushes.Red, corner_x(2), corner_y(2) + 10)

@@ -60,12 +60,12 @@ Partial Class Form1
     Public bekkai_ari(Max_groupe_count) As Boolean
     Public groupe(Max_groupe_count, 3) As Short '1列目：所属するグループ番号、2列目：科目の種類で決まる0～5の数値、3列目：科目の種類で決まる0～5の数値
     Dim seikai_blank_filenam As String = ""
-    Dim org_f_9 As String =
+    Dim sheet_filter As String =
        "JPEG(*.jpg)|*.jpg|ビットマップ(*.bmp)|*.bmp|PNG(*.png)|*.png|tif(*.tif*)|*.tif*|pdf(*.pdf)|*.pdf|zip(*.zip)|*.zip"
     ''' <summary>
     ''' The patterns are separated by semicolons, and "*.tif*" matches both .tif and .tiff.
     ''' </summary>
-    Dim org_f_10 As String = "*.bmp;*.jpg;*.jpeg;*.png;*.tif*;*.pdf;*.zip"
+    Dim sheet_file_names As String = "*.bmp;*.jpg;*.jpeg;*.png;*.tif*;*.pdf;*.zip"
     Dim tyudan_flg As Boolean = False
     Public jouken_kosu As Integer = 0
     Public jouken_tuki_mondai_groupe(20) As Integer
