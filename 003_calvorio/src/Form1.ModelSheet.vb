@@ -694,10 +694,6 @@ pass_:
 
     End Sub
 
-    Private Sub PictureBox1_Paint1(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs)
-        DrawPage(e.Graphics)
-    End Sub
-
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
         TabControl1.Hide()
     End Sub
