@@ -350,7 +350,7 @@ pass:
 
         Dim a_info As String
 
-        a_info = CStr("模範解答(正解)の画像を読み取りました。") + vbCrLf
+        a_info = "模範解答(正解)の画像を読み取りました。" + vbCrLf
 
         a_info = a_info + vbCrLf + "引き続き配点を入力する場合は「配点」" + vbCrLf + vbCrLf
         a_info = vbCrLf + a_info + "読み取り設定を変更し再読み取りする場合「設定」" + vbCrLf + vbCrLf
@@ -549,7 +549,7 @@ ERR_:
             ElseIf c_res = -999 Then
                 Return "err_999"
             Else
-                res = res + CStr(mcol_001)
+                res = res + mcol_001
             End If
         Next
 
