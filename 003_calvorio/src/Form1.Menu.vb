@@ -95,7 +95,7 @@ Partial Friend Class Form1
     ''' Puts the reading state back to its start: nothing read, nothing to register or grade.
     ''' </summary>
     Private Sub Set_ini()
-        mcol_001 = "0"
+        unmarked_char = "0"
         read_end = False
         get_angle_flg = False
         border_count = 0

@@ -16,7 +16,7 @@ Partial Friend Class Form1
     Dim org_f_0 As String, org_f_1 As String
 
     Private Const max_col_val As Integer = 255
-    Dim mcol_001 As String
+    Dim unmarked_char As String
     Dim chk_line_err_flg As Boolean
     Dim open_seika_flg As Boolean
 
@@ -541,7 +541,7 @@ ERR_:
 
         Dim c_res As Integer
         ' Each cell from x1 to x2 adds one entry: "1" when cell_chk returns -1, otherwise
-        ' mcol_001.
+        ' unmarked_char.
         For c As Integer = x1 To x2
             c_res = cell_chk(c, b, dip_flg)
             If c_res = -1 Then
@@ -549,7 +549,7 @@ ERR_:
             ElseIf c_res = -999 Then
                 Return "err_999"
             Else
-                res = res + mcol_001
+                res = res + unmarked_char
             End If
         Next
 
