@@ -3,7 +3,7 @@ Imports System.IO.Compression
 
 Public Class Form1
     Private source_file As String
-    Private seikai_or_not As Boolean = False '2値処理をするかどうか
+    Private seikai_or_not As Boolean = False
     Private cancel_flg As Boolean = False
     Private tmp_out_folder As String = System.IO.Directory.GetCurrentDirectory & "\workspace"
 
